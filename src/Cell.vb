@@ -120,7 +120,7 @@ Public Class Cell
         Next
         ' The cell belongs to each of its own houses, so the OR above includes it and it is
         ' removed here.
-        Me.PeerMask.ExceptWith(Me.Index)
+        Me.PeerMask(Me.Index) = False
         Me.Peers.Clear()
         For Each nc As Candidate In Me.Candidates : nc.SetMemberships() : Next
         For Pqx As Int32 = 0 To 80

@@ -8,6 +8,19 @@ Public Class Filters
     Public Items() As Filter
     Public Rect As Rectangle
 
+    ''' <summary>
+    ''' Nine digit buttons and the pairs button, 20 pixels square and 22 apart, starting at the
+    ''' grid's left edge. SetTop gives them their height on the form.
+    ''' </summary>
+    Public Sub New(ByVal gd As Grid)
+        ReDim Items(9)
+        For i As Integer = 0 To 8
+            Items(i) = New Filter(gd, Numbers.Item(i), gd.Sizer.Left + i * 22)
+        Next
+        Items(9) = New Filter(gd, Numbers.Mixed, gd.Sizer.Left + 9 * 22)
+        Rect = New Rectangle(gd.Sizer.Left, 0, 10 * 22, 20)
+    End Sub
+
     Public Function Contains(ByVal x As Integer, ByVal y As Integer) As Boolean
         Return Rect.Contains(x, y)
     End Function
@@ -38,6 +51,32 @@ Public Class Filter
 
     Private Rect As Rectangle
     Private sf As StringFormat
+
+    ''' <summary>
+    ''' The mixed number makes the pairs button, which has no almost or done images.
+    ''' </summary>
+    Public Sub New(ByVal gd As Grid, ByVal nbr As Number, ByVal x As Integer)
+        Grid = gd
+        Number = nbr
+        IsPairs = nbr.IsMixed
+        Rect = New Rectangle(x, 0, 20, 20)
+        sf = New StringFormat
+        sf.Alignment = StringAlignment.Center
+        sf.LineAlignment = StringAlignment.Center
+        Dim rm As Resources.ResourceManager = My.Resources.ResourceManager
+        If IsPairs Then
+            imgNormal = CType(rm.GetObject("ftrPairs"), Image)
+            imgSelected = CType(rm.GetObject("ftrSelectPairs"), Image)
+        Else
+            Dim n As String = CStr(nbr.Index + 1)
+            imgNormal = CType(rm.GetObject("ftrNormal_" & n), Image)
+            imgAlmost = CType(rm.GetObject("ftrAlmost_" & n), Image)
+            imgDone = CType(rm.GetObject("ftrDone_" & n), Image)
+            imgSelected = CType(rm.GetObject("ftrSelect_" & n), Image)
+            imgSelAlmost = CType(rm.GetObject("ftrSelAlmost_" & n), Image)
+            imgSelDone = CType(rm.GetObject("ftrSelDone_" & n), Image)
+        End If
+    End Sub
 #End Region
 #Region "Public Properties and Methods"
     Public ReadOnly Property Top() As Integer

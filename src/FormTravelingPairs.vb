@@ -29,6 +29,46 @@ Public Class FormTravelingPairs
     Private DigitStrandCount() As Integer
     Private FontB As Font
 
+    ''' <summary>
+    ''' Sizes the arrays, gives the three N and the three Z strands their colours, works out which
+    ''' strand each sub-unit lies on, and lays out the six apartment buttons as small maps of the
+    ''' grid. The first band is shown at the start.
+    ''' </summary>
+    Public Sub New(ByVal gd As Grid)
+        InitializeComponent()
+        Grid = gd
+        ReDim Cells(2, 2, 2)
+        ReDim AvailableDigits(2, 2, 8)
+        ReDim StrandDigits(1, 2, 8)
+        ReDim SubUnitStrand(2, 2, 1)
+        ReDim AppRect(5)
+        ReDim BoxRect(5, 2)
+        ReDim DigitStrandCount(8)
+        FontB = New Font(Font, FontStyle.Bold)
+        StrandBrushes = New Brush(,) {{Brushes.LightSkyBlue, Brushes.LightGreen, Brushes.Khaki}, _
+                                      {Brushes.Plum, Brushes.LightSalmon, Brushes.PaleTurquoise}}
+        For box As Integer = 0 To 2
+            For line As Integer = 0 To 2
+                ' The N strand k meets box b on line (k + b) mod 3 and the Z strand on (k - b) mod 3.
+                SubUnitStrand(box, line, 0) = (line - box + 3) Mod 3
+                SubUnitStrand(box, line, 1) = (line + box) Mod 3
+            Next
+        Next
+        For a As Integer = 0 To 5
+            AppRect(a) = New Rectangle(20 + a * 114, 124, 78, 78)
+            For box As Integer = 0 To 2
+                ' Bands show their boxes side by side in their row, stacks one above the other.
+                If a < 3 Then
+                    BoxRect(a, box) = New Rectangle(AppRect(a).X + 3 + box * 24, AppRect(a).Y + 3 + a * 24, 22, 22)
+                Else
+                    BoxRect(a, box) = New Rectangle(AppRect(a).X + 3 + (a - 3) * 24, AppRect(a).Y + 3 + box * 24, 22, 22)
+                End If
+            Next
+        Next
+        AddHandler Paint, AddressOf FormPaint
+        AddHandler MouseDown, AddressOf FormMouseDown
+    End Sub
+
     Private Sub FormPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim n, i As Integer
         Dim h, j, k As Integer

@@ -12,6 +12,21 @@ Partial Public Class Game
     Public TipText As String
   End Structure
 
+  ''' <summary>
+  ''' The nine window styles, in the order of Options.Style and the Style0-8 buttons.
+  ''' </summary>
+  Private Enum Styles
+    Standard
+    Silver
+    SteelGray
+    Bronze
+    Oak
+    Green
+    Aluminium
+    Purple
+    BlueJeans
+  End Enum
+
 #End Region
 
   Private Sub PopupMenu_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PopupMenu.MouseUp
@@ -131,6 +146,23 @@ Partial Public Class Game
       Next
     Else
       DrawPopupMenuItem(e.Graphics, "Clear cell", 5, 5, True, RcClear)
+    End If
+  End Sub
+
+  ''' <summary>
+  ''' Draws one popup entry and stores its rectangle in rc for the click tests. The entry under the
+  ''' pointer is drawn selected, and an entry that cannot be used is drawn dimmed.
+  ''' </summary>
+  Private Sub DrawPopupMenuItem(ByVal g As Graphics, ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal enabled As Boolean, ByRef rc As Rectangle)
+    Dim sz As Size = g.MeasureString(s, Me.Font).ToSize
+    rc = New Rectangle(x - 1, y - 1, sz.Width + 1, sz.Height + 1)
+    If Not enabled Then
+      g.DrawString(s, Me.Font, BrushDim, x, y)
+    ElseIf PopupHasMouse AndAlso rc.Contains(PopupX, PopupY) Then
+      g.FillRectangle(BrushSelBack, rc)
+      g.DrawString(s, Me.Font, BrushSelFore, x, y)
+    Else
+      g.DrawString(s, Me.Font, BrushRCN, x, y)
     End If
   End Sub
 
@@ -430,6 +462,27 @@ Public Class ItemBox
     bm.SetPixel(4, 4, Color.FromArgb(0, c))
     bm.SetPixel(5, 4, Color.FromArgb(0, c))
     bm.SetPixel(6, 4, Color.FromArgb(0, c))
+  End Sub
+  ''' <summary>
+  ''' Works out the list, button and track rectangles from Left, Top, Width and Height. The scroll
+  ''' bar takes the right edge, and the thumb is sized again for the current count.
+  ''' </summary>
+  Public Sub SetScrollMeasurements()
+    Rect = New Rectangle(Left, Top, Width, Height)
+    ItemsRect = New Rectangle(Left + 2, Top + 2, Width - ScrollSize - 4, Height - 3)
+    ItemsRectF = ItemsRect
+    UpButtonRect = New Rectangle(Left + Width - ScrollSize - 1, Top + 1, ScrollSize, ScrollSize)
+    DownButtonRect = New Rectangle(UpButtonRect.X, Top + Height - ScrollSize - 1, ScrollSize, ScrollSize)
+    ScrollBackRect = New Rectangle(UpButtonRect.X, UpButtonRect.Bottom + 1, ScrollSize, DownButtonRect.Top - UpButtonRect.Bottom - 2)
+    ScrollButtonRect = New Rectangle(ScrollBackRect.X, ScrollBackRect.Y, ScrollSize, ScrollBackRect.Height)
+    UpButtonArrow1 = New Point(UpButtonRect.X + (ScrollSize - 7) \ 2, UpButtonRect.Y + (ScrollSize - 5) \ 2)
+    UpButtonArrow2 = New Point(UpButtonArrow1.X + 1, UpButtonArrow1.Y + 1)
+    DownButtonArrow1 = New Point(DownButtonRect.X + (ScrollSize - 7) \ 2, DownButtonRect.Y + (ScrollSize - 5) \ 2)
+    DownButtonArrow2 = New Point(DownButtonArrow1.X + 1, DownButtonArrow1.Y + 1)
+    ' SetCount sizes the thumb but scrolls to the top; the caller puts Pos back with SetPos.
+    Dim ps As Integer = Pos
+    SetCount(Count)
+    Pos = ps
   End Sub
   Public Sub SetCount(ByVal ct As Integer)
     Count = ct

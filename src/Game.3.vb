@@ -304,7 +304,7 @@ Partial Public Class Game
         gr.DrawLine(PenFBL, ClientSize.Width - 1, 1, ClientSize.Width - 1, ClientSize.Height - 1)
     End Sub
 
-    Private Sub DoRedraw(ByVal all As Boolean)
+    Private Sub DoRedraw(Optional ByVal all As Boolean = False)
 
         Dim gr As Graphics = CreateGraphics()
 

@@ -515,9 +515,8 @@ Partial Public Class Game
                         Return
                     End If
                 Else
-                    ' With any other tool the hatch tool is selected, using this cell's Contains
-                    ' as its test.
-                    Tools.SelectTool(ToolType.Hatch, AddressOf c.Contains)
+                    ' With any other tool the hatch tool is selected for the digit in this cell.
+                    Tools.SelectTool(ToolType.Hatch, c.Contains)
                 End If
                 Return
             End If

@@ -356,6 +356,39 @@ Partial Class Game
         LabelAttempts.Text = "Attempts: " & count.ToString
     End Sub
 
+    ''' <summary>
+    ''' Lays out the window around the grid: the filter strip above it, the colour palette along
+    ''' its right edge, the LEDs and the status bar under it, and the solver log panel to the right
+    ''' while View > Solver Log is checked. Runs at start, on a Solver Log toggle and whenever the
+    ''' grid reports a new size.
+    ''' </summary>
+    Private Sub GridSizeChanged() Handles Grid.SizeChanged
+        Dim w As Integer = Sizer.Right + 14
+        SetListSizes()
+        If McAnalyzeA.Checked Then w = DescBox.Left + DescBox.Width + 10
+        ClientSize = New Size(w, Sizer.ClientHeight)
+        Filters.SetTop(Sizer.Top - 40)
+        For Each p As Led.Painter In LedPainter
+            p.SetMeasurements()
+        Next
+        LedsRect = New Rectangle(Sizer.Left, Sizer.LedsTop, Sizer.Width, Sizer.LedsHeight)
+        StatusRect = New Rectangle(0, Sizer.StatusBarTop, w, Sizer.StatusBarHeight)
+        ' The fourteen swatches fill the gap between the grid and the solver log panel.
+        Dim h As Integer = Sizer.Height \ 14
+        ColorRect(0) = New Rectangle(Sizer.Right + 3, Sizer.Top, 8, h * 14)
+        For i As Integer = 1 To 14
+            ColorRect(i) = New Rectangle(Sizer.Right + 3, Sizer.Top + (i - 1) * h, 8, h - 2)
+        Next
+        ' The four panel buttons share the row above the lists.
+        rcu = New Rectangle(Sizer.Right + 12, Sizer.Top - 20, 100, 17)
+        rca = New Rectangle(Sizer.Right + 115, Sizer.Top - 20, 100, 17)
+        rcl = New Rectangle(Sizer.Right + 218, Sizer.Top - 20, 100, 17)
+        rcd = New Rectangle(Sizer.Right + 321, Sizer.Top - 20, 100, 17)
+        ButtonCancel.Location = New Point(Sizer.Left + (Sizer.Width - ButtonCancel.Width) \ 2, Sizer.Top + Sizer.Height \ 2)
+        LabelAttempts.Location = New Point(Sizer.Left + (Sizer.Width - LabelAttempts.Width) \ 2, ButtonCancel.Top - 24)
+        Refresh()
+    End Sub
+
     Private Sub SetListSizes()
         ' hh is the height left for the lists. Example: Bottom 600, MenuHeight 24, CharHeight 16
         ' and RowHeight 16 give hh = 564. The description box is 82 high at Top 542. With it

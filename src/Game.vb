@@ -92,7 +92,7 @@ Partial Public Class Game
     Private Sizer As Sizer
 
     ' Updated by the Recent_Files object.
-    Private Recent As RecentFiles                           ' Most recently used files
+    Private Recent As New RecentFiles("SudoCue", 4)          ' Most recently used files
 
     ' Colors
     Private BrushRCN As Brush
@@ -127,11 +127,10 @@ Partial Public Class Game
     Private DoRedrawDesc As Boolean
 
     ' Status Bar drawing
-    Private StatusPanels() As PanelInfo
+    Private StatusPanels(7) As PanelInfo
     ''' <summary>
-    ''' StatusPanels is declared without bounds and stays Nothing until it is allocated, so indexing
-    ''' it before that throws NullReferenceException. PanelCount and PanelIndex start at 0, and
-    ''' nothing in these declarations ties them to its length.
+    ''' StatusPanels holds the eight panels the status bar can show at once. PanelCount and
+    ''' PanelIndex start at 0.
     ''' </summary>
     Private PanelCount As Integer
     Private PanelIndex As Integer
@@ -152,9 +151,9 @@ Partial Public Class Game
     Private rcd As Rectangle 'Dot
 
     ' Item boxes
-    Private TricksBox As ItemBox
-    Private RoundsBox As ItemBox
-    Private DescBox As ItemBox
+    Private TricksBox As New ItemBox
+    Private RoundsBox As New ItemBox
+    Private DescBox As New ItemBox
 
     ' Options
     Private ShowUsed As Boolean
@@ -171,13 +170,13 @@ Partial Public Class Game
     Private SelectedColor As Integer
     Private ShowColors As Boolean
     ''' <summary>
-    ''' Nothing until allocated, like StatusPanels. ShowColors starts False and SelectedColor starts
-    ''' at 0.
+    ''' ColorRect(0) bounds the palette and 1 to 14 are the swatches. ShowColors starts False and
+    ''' SelectedColor starts at 0.
     ''' </summary>
-    Private ColorRect() As Rectangle
+    Private ColorRect(14) As Rectangle
 
     ' Led painters
-    Private LedPainter() As Led.Painter ' These paint the LEDs (Painter + Led)
+    Private LedPainter(8) As Led.Painter ' These paint the LEDs (Painter + Led)
 
     ' Do we show hints?
     Private HintVisible As Boolean
@@ -228,12 +227,12 @@ Partial Public Class Game
     Private PopupHasMouse As Boolean
 
     ''' <summary>
-    ''' Like StatusPanels, these three arrays are Nothing until allocated. RcClear is a single
-    ''' Rectangle and holds Rectangle.Empty until it is set.
+    ''' One rectangle per digit, set when the popup is painted. RcClear is a single Rectangle and
+    ''' holds Rectangle.Empty until it is set.
     ''' </summary>
-    Private RcPlace() As Rectangle
-    Private RcDisable() As Rectangle
-    Private RcEnable() As Rectangle
+    Private RcPlace(8) As Rectangle
+    Private RcDisable(8) As Rectangle
+    Private RcEnable(8) As Rectangle
     Private RcClear As Rectangle
 
 #End Region

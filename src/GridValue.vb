@@ -139,7 +139,7 @@ Public Class GridValue
             For p = 0 To pc
 
                 bm = CType(Grid.Patterns.Items(p), BitMask)
-                If bm.Item(cel.Index) = include Then
+                If bm(cel.Index) = include Then
 
                     Patterns(PatternCount) = p
                     PatternCount += 1
@@ -154,7 +154,7 @@ Public Class GridValue
             For p = 0 To pc
 
                 bm = CType(Grid.Patterns.Items(Patterns(p)), BitMask)
-                If bm.Item(cel.Index) = include Then
+                If bm(cel.Index) = include Then
 
                     Patterns(PatternCount) = Patterns(p)
                     PatternCount += 1

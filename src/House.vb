@@ -115,7 +115,7 @@ Public MustInherit Class House
         For n As Integer = 0 To 80
 
             CellIndex(n) = -1
-            If CellMask.Item(n) Then
+            If CellMask(n) Then
 
                 CellIndex(n) = i
                 i += 1

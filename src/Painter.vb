@@ -52,4 +52,33 @@ Public MustInherit Class Painter
         Me.RevIndex(8) = 2
     End Sub
 
+    ''' <summary>
+    ''' Lays out every rectangle from Left and Top, which the derived painter sets before calling
+    ''' this. The outline takes CellWidth pixels from the border pixel at Left - 1, the size of
+    ''' the focus bitmaps, and the marks sit on a 3x3 raster of MarkSize squares.
+    ''' </summary>
+    Public Overridable Sub SetMeasurements()
+        Width = Sizer.CellWidth - Sizer.CellBorderWidth
+        Height = Sizer.CellHeight - Sizer.CellBorderWidth
+        DigitX = Left + Sizer.DigitX
+        DigitY = Top + Sizer.DigitY
+        PointFocus = New Point(Left - 1, Top - 1)
+        RectBorder = New Rectangle(Left - 1, Top - 1, Width, Height)
+        RectBack = New Rectangle(Left, Top, Width - 1, Height - 1)
+        RectBack2 = Rectangle.Inflate(RectBack, -2, -2)
+        RectHatchRow = New Rectangle(Left, Top + Height \ 2 - Height \ 10, Width - 1, Height \ 5)
+        RectHatchCol = New Rectangle(Left + Width \ 2 - Width \ 10, Top, Width \ 5, Height - 1)
+        Dim mx() As Integer = {Sizer.MarkX1, Sizer.MarkX2, Sizer.MarkX3}
+        Dim my() As Integer = {Sizer.MarkY1, Sizer.MarkY2, Sizer.MarkY3}
+        For i As Integer = 0 To 8
+            RectMark(i) = New Rectangle(Left + mx(i Mod 3), Top + my(i \ 3), Sizer.MarkSize, Sizer.MarkSize)
+        Next
+        ' Without positions, n marks fill the first n slots in reading order.
+        For n As Integer = 1 To 9
+            For j As Integer = 0 To n - 1
+                RectMarkS(n, j) = RectMark(j)
+            Next
+        Next
+    End Sub
+
 End Class

@@ -170,6 +170,31 @@ Partial Public Class Sizer
         gd.Bitmaps.Refresh(gd)
     End Sub
 
+    ''' <summary>
+    ''' The vertical twin of the column layout in SetMeasurements. The grid starts 42 pixels below
+    ''' the menu, which leaves room for the filter strip and the column ruler, and the LED strip
+    ''' follows right under the grid.
+    ''' </summary>
+    Public Sub SetVerticalPositions(ByVal menuHeight As Integer)
+        Top = 42 + menuHeight
+        CellBorderTop(0) = Top + GridBorderWidth
+        For r As Integer = 1 To 8
+            CellBorderTop(r) = CellBorderTop(r - 1) + CellHeight
+            If r = 3 Then HorSeparator1Top = CellBorderTop(r)
+            If r = 6 Then HorSeparator2Top = CellBorderTop(r)
+            If r Mod 3 = 0 Then CellBorderTop(r) += BoxSeparatorWidth
+        Next
+        For r As Integer = 0 To 8
+            CellTop(r) = CellBorderTop(r) + GridBorderWidth
+        Next
+        Bottom = CellBorderTop(8) + CellHeight
+        Height = Bottom + GridBorderWidth - Top
+        RectGrid = New Rectangle(Left, Top, Width, Height)
+        RectRulerLeft = New Rectangle(0, Top, Left, Height)
+        RectRulerTop = New Rectangle(Left, Top - 18, Width, 18)
+        LedsTop = Bottom + 2
+    End Sub
+
     Public ReadOnly Property StatusBarHeight() As Integer
         Get
             Return CharHeight + 4

@@ -9,7 +9,7 @@ Partial Public Class Painter
     Private Rect2, Rect3, Rect4, Rect5 As Rectangle
     Private X, Y As Integer
     ''' <summary>
-    ''' Six slots each, indexed by the Color values None through Red; each colour has four shades, 1
+    ''' Six slots each, indexed by the Color values Off through Disabled; each colour has four shades, 1
     ''' darkest to 4 lightest.
     ''' </summary>
     Private Shared BrushShade1(5) As Brush, BrushShade2(5) As Brush
@@ -24,15 +24,15 @@ Partial Public Class Painter
     Public Shared Sub Initialize(ByVal ft As Font)
         Font1 = ft
         ' Initialize brushes for shading
-        BrushShade1(Color.None) = SystemBrushes.ControlDark
-        BrushShade2(Color.None) = SystemBrushes.Control
-        BrushShade3(Color.None) = SystemBrushes.Control
-        BrushShade4(Color.None) = SystemBrushes.ControlLight
-        ' For each colour, shade values rise from 1 to 4; Gray is 6A, 7E, 98, CC.
-        BrushShade1(Color.Gray) = New SolidBrush(System.Drawing.Color.FromArgb(&H6A, &H6A, &H6A))
-        BrushShade2(Color.Gray) = New SolidBrush(System.Drawing.Color.FromArgb(&H7E, &H7E, &H7E))
-        BrushShade3(Color.Gray) = New SolidBrush(System.Drawing.Color.FromArgb(&H98, &H98, &H98))
-        BrushShade4(Color.Gray) = New SolidBrush(System.Drawing.Color.FromArgb(&HCC, &HCC, &HCC))
+        BrushShade1(Color.Off) = SystemBrushes.ControlDark
+        BrushShade2(Color.Off) = SystemBrushes.Control
+        BrushShade3(Color.Off) = SystemBrushes.Control
+        BrushShade4(Color.Off) = SystemBrushes.ControlLight
+        ' For each colour, shade values rise from 1 to 4; Disabled is 6A, 7E, 98, CC.
+        BrushShade1(Color.Disabled) = New SolidBrush(System.Drawing.Color.FromArgb(&H6A, &H6A, &H6A))
+        BrushShade2(Color.Disabled) = New SolidBrush(System.Drawing.Color.FromArgb(&H7E, &H7E, &H7E))
+        BrushShade3(Color.Disabled) = New SolidBrush(System.Drawing.Color.FromArgb(&H98, &H98, &H98))
+        BrushShade4(Color.Disabled) = New SolidBrush(System.Drawing.Color.FromArgb(&HCC, &HCC, &HCC))
         BrushShade1(Color.Green) = New SolidBrush(System.Drawing.Color.FromArgb(&H20, &HD0, &H20))
         BrushShade2(Color.Green) = New SolidBrush(System.Drawing.Color.FromArgb(&H30, &HE0, &H30))
         BrushShade3(Color.Green) = New SolidBrush(System.Drawing.Color.FromArgb(&H40, &HF0, &H40))
@@ -59,6 +59,20 @@ Partial Public Class Painter
         ' Sizer is assigned before SetMeasurements, which runs next.
         Me.Sizer = sz
         SetMeasurements()
+    End Sub
+
+    ''' <summary>
+    ''' Places the LED under the grid column of the same index, with its caption below it. Rect1
+    ''' takes the whole column, so a click anywhere in it counts.
+    ''' </summary>
+    Public Sub SetMeasurements()
+        Dim centre As Integer = Sizer.CellLeft(Index) + Sizer.CellWidth \ 2
+        Rect1 = New Rectangle(Sizer.CellLeft(Index), Sizer.LedsTop, Sizer.CellWidth - 1, Sizer.LedsHeight - 2)
+        Rect2 = New Rectangle(centre - 8, Sizer.LedsTop + 4, 16, 10)
+        Rect3 = New Rectangle(Rect2.X + 2, Rect2.Y + 2, Rect2.Width - 4, 3)
+        Rect4 = New Rectangle(Rect2.X + 2, Rect2.Y + 5, Rect2.Width - 4, Rect2.Height - 6)
+        X = centre - Sizer.CharWidth \ 2
+        Y = Sizer.LedsTop + 17
     End Sub
 
     ''' <summary>

@@ -192,7 +192,7 @@ Namespace Tricks
 
                 For i As Int32 = 0 To Me.Max
                     Me.Cells(i) = ce(i)
-                    Me.Mask.Value(ce(i).Index) = True
+                    Me.Mask(ce(i).Index) = True
                 Next
 
                 For i As Int32 = 0 To vmHash.Count - 1

@@ -3,7 +3,7 @@ Namespace Tricks
     ''' Places one digit taken from the known solution into an unplaced cell.
     ''' </summary>
     Public NotInheritable Class BruteForce
-        Inherits Sudoku.Trick
+        Inherits Trick
         Public Sub New(ByVal g As Sudoku.Grid, ByVal n As Integer)
             MyBase.New(g, n, "Brute Force", "BF", 1200, False, 4)
             IsElimination = False

@@ -4,7 +4,7 @@ Namespace Tricks
     ''' Places the last missing digit when a row, column or box has one empty cell left.
     ''' </summary>
     Public NotInheritable Class FullHouse
-        Inherits Sudoku.Trick
+        Inherits Trick
         Public Sub New(ByVal g As Sudoku.Grid, ByVal n As Integer)
             MyBase.New(g, n, "Full House", "FH", 4, True, 0)
             IsPlacement = True

@@ -5,7 +5,7 @@ Namespace Tricks
     ''' side of one exclusion.
     ''' </summary>
     Public NotInheritable Class MedusaBridge
-        Inherits Sudoku.Trick
+        Inherits Trick
         Public Sub New(ByVal g As Sudoku.Grid, ByVal n As Integer)
             MyBase.New(g, n, "Medusa Bridge", "MB", 380, False, 3)
             Description = "One or more candidates can see both opposite colors of 2 bridged bivalue/bilocation clusters."

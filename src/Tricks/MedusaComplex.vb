@@ -4,7 +4,7 @@ Namespace Tricks
     ''' covered from both sides of one exclusion is removed.
     ''' </summary>
     Public NotInheritable Class MedusaComplex
-        Inherits Sudoku.Trick
+        Inherits Trick
         Public Sub New(ByVal g As Sudoku.Grid, ByVal n As Integer)
             MyBase.New(g, n, "Medusa Complex", "MX", 450, False, 4)
             Description = "One or more cells can see both end colors of 2 complex linked bivalue/bilocation clusters."

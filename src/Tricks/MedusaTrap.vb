@@ -4,7 +4,7 @@ Namespace Tricks
     ''' both colors of that cluster.
     ''' </summary>
     Public NotInheritable Class MedusaTrap
-        Inherits Sudoku.Trick
+        Inherits Trick
         ''' <summary>
         ''' This list is reused and cleared at the start of each FindTrap.
         ''' </summary>

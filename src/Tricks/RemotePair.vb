@@ -4,7 +4,7 @@ Namespace Tricks
     ''' number of links apart loses both digits.
     ''' </summary>
     Public NotInheritable Class RemotePair
-        Inherits Sudoku.Trick
+        Inherits Trick
         Public Sub New(ByVal g As Sudoku.Grid, ByVal n As Integer)
             MyBase.New(g, n, "Remote Pair", "RP", 110, True, 2)
             Enabled = True

@@ -4,7 +4,7 @@ Namespace Tricks
     ''' and always reports a step.
     ''' </summary>
     Public NotInheritable Class Surrender
-        Inherits Sudoku.Trick
+        Inherits Trick
         Public Sub New(ByVal g As Sudoku.Grid, ByVal n As Integer)
             MyBase.New(g, n, "Surrender", "SR", 9000, True, 4, String.Empty)
             SearchBreak = True

@@ -1,6 +1,6 @@
 Namespace Tricks
     Public NotInheritable Class TableError
-        Inherits Sudoku.Trick
+        Inherits Trick
         Public Sub New(ByVal g As Sudoku.Grid, ByVal n As Integer)
             MyBase.New(g, n, "Table Conflict", "TC", 600, False, 4)
             IsElimination = True

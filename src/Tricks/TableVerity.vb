@@ -1,6 +1,6 @@
 Namespace Tricks
     Public NotInheritable Class TableVerity
-        Inherits Sudoku.Trick
+        Inherits Trick
         Public Sub New(ByVal g As Sudoku.Grid, ByVal n As Integer)
             MyBase.New(g, n, "Table Verity", "TV", 600, False, 4)
             IsElimination = True

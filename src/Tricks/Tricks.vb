@@ -329,7 +329,7 @@ Namespace Tricks
                     Case 2
                         Return "Something can be done with digit " & cd.Number.Symbol
                     Case Else
-                        Return "Take a closer look at " & cd.Cell.Name()
+                        Return "Take a closer look at " & cd.Cell.Name
                 End Select
             End Function
         End Class
@@ -587,13 +587,13 @@ Namespace Tricks
 
             Public Overrides ReadOnly Property Description() As String
                 Get
-                    Return "All other candidates are eliminated for " & cd.Cell.Name()
+                    Return "All other candidates are eliminated for " & cd.Cell.Name
                 End Get
             End Property
 
             Public Overrides ReadOnly Property Text() As String
                 Get
-                    Return "Naked single for digit " & cd.Number.Symbol & " in " & cd.Cell.Name()
+                    Return "Naked single for digit " & cd.Number.Symbol & " in " & cd.Cell.Name
                 End Get
             End Property
 
@@ -606,7 +606,7 @@ Namespace Tricks
                     Case 2
                         Return "Something can be done with digit " & cd.Number.Symbol
                     Case Else
-                        Return "Take a closer look at " & cd.Cell.Name()
+                        Return "Take a closer look at " & cd.Cell.Name
                 End Select
             End Function
 
