@@ -86,6 +86,8 @@ Public Class Tricks
         '--- Constraint Analysis ---
         ConstraintSubsets = New ConstraintSubsets(g, Items.Count)
         Items.Add(New AlmostLockedSet(g, Items.Count))
+        Items.Add(New AlmostLockedDigits(g, Items.Count))
+        Items.Add(New NRCZT(g, Items.Count))
 
         '--- Assumptions, Errors, Nishio, DLX and Surrender come last
         Nishio = New Nishio(g, Items.Count)

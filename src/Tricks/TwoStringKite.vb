@@ -51,7 +51,7 @@ Public NotInheritable Class TwoStringKite
                         For j As Integer = 0 To 8 Step 1
                             h2 = Grid.Columns.Houses(j).Units(d).SolverHash
                             ' h2 is the hash for the column strong pair
-                            If h2.Count = 2 AndAlso h2.Members(0) <> i And h2.Members(1) <> i Then
+                            If h2.Count = 2 AndAlso h2.Members(0) <> i AndAlso h2.Members(1) <> i Then
                                 If h2.Members(0) \ 3 <> h2.Members(1) \ 3 Then
                                     ' Members at the same <> position so they can't be in the same box
                                     ' Store the cells
