@@ -1,5 +1,11 @@
+Imports System.Reflection
+Imports System.Runtime.InteropServices
+
+' Windows Forms under Mono wants one thread at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
-''' Builds the model the way Game does, without a window, and starts the program itself.
+''' Builds the model the way Game does, and the Game window itself with a chosen command line.
 ''' </summary>
 Public Module Helpers
 
@@ -20,34 +26,49 @@ Public Module Helpers
     End Function
 
     ''' <summary>
-    ''' Starts Sudoku.exe under Mono with the given arguments, as the README's start command does.
+    ''' Sets up the puzzle and starts play mode, with every trick enabled when all is set.
     ''' </summary>
-    Public Function StartProgram(ByVal arguments As String) As Process
-        Dim psi As New ProcessStartInfo("mono", Chr(34) & New Uri(GetType(Game).Assembly.CodeBase).LocalPath & Chr(34) & " " & arguments)
-        psi.UseShellExecute = False
-        Return Process.Start(psi)
+    Public Function PlayGrid(ByVal puzzle As String, Optional ByVal all As Boolean = False) As Grid
+        Dim gd As Grid = SetupGrid(puzzle)
+        If all Then
+            For Each t As Tricks.Trick In gd.Tricks.Items
+                t.Enabled = True
+            Next
+            gd.Tricks.Initialized()
+        End If
+        Assert.True(gd.StartPlayMode(LoadType.PlaySetup))
+        Return gd
+    End Function
+
+    <DllImport("__Internal")>
+    Private Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv As String()) As Integer
     End Function
 
     ''' <summary>
-    ''' Waits up to 30 seconds for a window whose title matches the pattern, then ends the program.
+    ''' Creates the main window as Program.Main does, with args after the program name on its
+    ''' command line.
     ''' </summary>
-    Public Function WaitForWindow(ByVal program As Process, ByVal pattern As String) As Boolean
-        Try
-            For i As Integer = 1 To 60
-                Dim psi As New ProcessStartInfo("xdotool", "search --name " & Chr(34) & pattern & Chr(34))
-                psi.UseShellExecute = False
-                psi.RedirectStandardOutput = True
-                Using p As Process = Process.Start(psi)
-                    Dim found As String = p.StandardOutput.ReadToEnd()
-                    p.WaitForExit()
-                    If found.Trim.Length > 0 Then Return True
-                End Using
-                Threading.Thread.Sleep(500)
-            Next
-            Return False
-        Finally
-            program.Kill()
-        End Try
+    Public Function NewGame(ByVal ParamArray args() As String) As Game
+        Dim argv As New List(Of String) From {"Sudoku.exe"}
+        argv.AddRange(args)
+        mono_runtime_set_main_args(argv.Count, argv.ToArray())
+        Return New Game()
+    End Function
+
+    ''' <summary>
+    ''' Reads a private field of the window, such as its Grid. WithEvents fields are properties.
+    ''' </summary>
+    Public Function Field(Of T)(ByVal frm As Game, ByVal name As String) As T
+        Dim fi As FieldInfo = GetType(Game).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        If fi IsNot Nothing Then Return CType(fi.GetValue(frm), T)
+        Return CType(GetType(Game).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), T)
+    End Function
+
+    ''' <summary>
+    ''' Calls one of the window's private methods, the way its menus and keys do.
+    ''' </summary>
+    Public Function Invoke(ByVal frm As Game, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return GetType(Game).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
     End Function
 
 End Module

@@ -6,22 +6,16 @@ Public Class SetupTests
 #Region "Start-up"
 
     <Fact>
-    Public Sub ProgramOpensItsWindow()
-        Assert.True(WaitForWindow(StartProgram(""), "^SudoCue$"))
-    End Sub
-
-    <Fact>
-    Public Sub GridIsSetUpAsGameBuildsIt()
-        Using bm As New Bitmap(10, 10), gr As Graphics = Graphics.FromImage(bm)
-            Dim sel As New CellSelection()
-            Dim gd As New Grid(gr, sel)
+    Public Sub GameStartsWithAnEmptyGridInSetupMode()
+        Using frm As Game = NewGame()
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Assert.Equal(DrawMode.Setup, gd.FillMode)
             Assert.Equal(0, gd.FillCount)
             Assert.Equal(27, gd.ActiveHouses.Count)
             Assert.Equal(54, gd.ActiveBasicSegments.Count)
-            Assert.Same(gd.Locations(0), sel.Current)
+            Assert.Same(gd.Locations(0), gd.Selection.Current)
             Assert.Equal(20, gd.Cells(40).Peers.Count)
-            Assert.Equal(0, gd.LocationIndexAtXY(gd.Sizer.CellLeft(0) + 2, gd.Sizer.CellTop(0) + 2))
+            Assert.Equal(gd.Sizer.ClientHeight, frm.ClientSize.Height)
             Assert.Equal(80, gd.LocationIndexAtXY(gd.Sizer.CellLeft(8) + 2, gd.Sizer.CellTop(8) + 2))
         End Using
     End Sub
@@ -32,14 +26,17 @@ Public Class SetupTests
 
     <Fact>
     Public Sub GivenIsEnteredAndCleared()
-        Dim gd As Grid = NewGrid()
-        gd.DoMove(gd.Cells(10), Numbers.Item(4))
-        Assert.Equal(CellStatus.Given, gd.Cells(10).Status)
-        Assert.Equal(1, gd.GivenCount)
-        Assert.False(gd.Cells(11).Candidates(4).SolverAvailable)
-        gd.DoMove(gd.Cells(10), Numbers.None)
-        Assert.True(gd.Cells(10).Contains.IsNone)
-        Assert.Equal(0, gd.FillCount)
+        Using frm As Game = NewGame()
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+            gd.Selection.Select(gd.Locations(10))
+            Invoke(frm, "NumberKeyPressed", Numbers.Item(4))
+            Assert.Equal(CellStatus.Given, gd.Cells(10).Status)
+            Assert.Equal(1, gd.GivenCount)
+            Assert.False(gd.Cells(11).Candidates(4).SolverAvailable)
+            Invoke(frm, "NumberKeyPressed", Numbers.None)
+            Assert.True(gd.Cells(10).Contains.IsNone)
+            Assert.Equal(0, gd.FillCount)
+        End Using
     End Sub
 
     <Fact>
