@@ -71,10 +71,19 @@ Public Class UserMove
         Me.Defined = True
 
     End Sub
+    ''' <summary>
+    ''' Digits are undone last to first, so an overwrite clears the new digit before the old one
+    ''' returns; marks follow once the digits are back, when the peers allow them again.
+    ''' </summary>
     Public Sub Undo()
 
-        For j As Integer = 0 To Effects.Count - 1
-            DirectCast(Effects(j), Effect).Undo()
+        For j As Integer = Effects.Count - 1 To 0 Step -1
+            Dim ef As Effect = DirectCast(Effects(j), Effect)
+            If ef.Type = EffectType.Placement Or ef.Type = EffectType.Clearance Then ef.Undo()
+        Next
+        For j As Integer = Effects.Count - 1 To 0 Step -1
+            Dim ef As Effect = DirectCast(Effects(j), Effect)
+            If ef.Type = EffectType.EraseMark Or ef.Type = EffectType.WriteMark Then ef.Undo()
         Next
 
     End Sub
