@@ -50,8 +50,8 @@ Partial Public Class Game
     McPrevC.Enabled = Grid.Setups.Pos > 1
     McNextA.Enabled = Grid.Setups.HasMore
     McNextC.Enabled = Grid.Setups.HasMore
-    MpCollectionA.Enabled = Grid.Setups.HasPrevious
-    MpCollectionC.Enabled = Grid.Setups.HasPrevious
+    MpCollectionA.Enabled = Grid.Setups.Count > 1
+    MpCollectionC.Enabled = Grid.Setups.Count > 1
   End Sub
 
 

@@ -56,19 +56,19 @@ Public Module Helpers
     End Function
 
     ''' <summary>
-    ''' Reads a private field of the window, such as its Grid. WithEvents fields are properties.
+    ''' Reads a private field of a form, such as the window's Grid. WithEvents fields are properties.
     ''' </summary>
-    Public Function Field(Of T)(ByVal frm As Game, ByVal name As String) As T
-        Dim fi As FieldInfo = GetType(Game).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+    Public Function Field(Of T)(ByVal frm As Object, ByVal name As String) As T
+        Dim fi As FieldInfo = frm.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
         If fi IsNot Nothing Then Return CType(fi.GetValue(frm), T)
-        Return CType(GetType(Game).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), T)
+        Return CType(frm.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), T)
     End Function
 
     ''' <summary>
-    ''' Calls one of the window's private methods, the way its menus and keys do.
+    ''' Calls one of a form's private methods, the way its menus, buttons and keys do.
     ''' </summary>
-    Public Function Invoke(ByVal frm As Game, ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return GetType(Game).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
+    Public Function Invoke(ByVal frm As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return frm.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
     End Function
 
 End Module
