@@ -207,10 +207,10 @@ Partial Public Class Game
             RoundsBox.Pos = 0
             Me.Refresh()
 
-            If SaveFileDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+            If SaveFileDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then GoTo Cancelled
 
             Dim frm As New FormIndex(Grid.Setups, True)
-            If frm.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
+            If frm.ShowDialog <> Windows.Forms.DialogResult.OK Then GoTo Cancelled
 
             ' A thread start delegate takes no arguments, so the target file and collection
             ' position are handed over in these fields. Classify, quick solve and optimize all use
@@ -224,12 +224,16 @@ Partial Public Class Game
             ' Below-normal priority favours the interface thread over the long collection run.
             thr.Priority = System.Threading.ThreadPriority.BelowNormal
             thr.Start()
+            Return
 
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.Critical, "Classify")
-            ' No thread was started, so nothing else would clear ProcessRunning.
-            Grid.ProcessRunning = False
         End Try
+
+Cancelled:
+        ' No thread was started, so nothing else would clear ProcessRunning or end the wait.
+        Grid.ProcessRunning = False
+        EndWait()
 
     End Sub
 
@@ -246,10 +250,18 @@ Partial Public Class Game
         TricksBox.Pos = 0
         RoundsBox.Pos = 0
 
-        ' This pairs with the MustWait call in ClassifyCollection.
-        EndWait()
-        Me.Refresh()
+        ' This pairs with the MustWait call in ClassifyCollection. The window is only touched on
+        ' its own thread.
+        Me.Invoke(New MethodInvoker(AddressOf EndWaitAndRefresh))
 
+    End Sub
+
+    ''' <summary>
+    ''' Ends a worker thread's job on the window's own thread.
+    ''' </summary>
+    Private Sub EndWaitAndRefresh()
+        EndWait()
+        Refresh()
     End Sub
 
 #End Region
@@ -308,10 +320,10 @@ Partial Public Class Game
             RoundsBox.Pos = 0
             Me.Refresh()
 
-            If SaveFileDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+            If SaveFileDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then GoTo Cancelled
 
             Dim frm As New FormIndex(Grid.Setups, True)
-            If frm.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
+            If frm.ShowDialog <> Windows.Forms.DialogResult.OK Then GoTo Cancelled
 
             ClassifyFilename = SaveFileDialog.FileName
             ClassifyPos = Grid.Setups.Pos
@@ -319,10 +331,14 @@ Partial Public Class Game
             Dim thr As New System.Threading.Thread(AddressOf QuickSolveStart)
             thr.Priority = System.Threading.ThreadPriority.BelowNormal
             thr.Start()
+            Return
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.Critical, "Quick Solve")
-            Grid.ProcessRunning = False
         End Try
+
+Cancelled:
+        Grid.ProcessRunning = False
+        EndWait()
 
     End Sub
 
@@ -340,8 +356,7 @@ Partial Public Class Game
         TricksBox.Pos = 0
         RoundsBox.Pos = 0
 
-        EndWait()
-        Me.Refresh()
+        Me.Invoke(New MethodInvoker(AddressOf EndWaitAndRefresh))
 
     End Sub
 
@@ -366,10 +381,10 @@ Partial Public Class Game
             RoundsBox.Pos = 0
             Me.Refresh()
 
-            If SaveFileDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+            If SaveFileDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then GoTo Cancelled
 
             Dim frm As New FormIndex(Grid.Setups, True)
-            If frm.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
+            If frm.ShowDialog <> Windows.Forms.DialogResult.OK Then GoTo Cancelled
 
             ClassifyFilename = SaveFileDialog.FileName
             ClassifyPos = Grid.Setups.Pos
@@ -377,10 +392,14 @@ Partial Public Class Game
             Dim thr As New System.Threading.Thread(AddressOf OptimizeFileStart)
             thr.Priority = System.Threading.ThreadPriority.BelowNormal
             thr.Start()
+            Return
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.Critical, "Optimize File")
-            Grid.ProcessRunning = False
         End Try
+
+Cancelled:
+        Grid.ProcessRunning = False
+        EndWait()
 
     End Sub
 
@@ -398,8 +417,7 @@ Partial Public Class Game
         TricksBox.Pos = 0
         RoundsBox.Pos = 0
 
-        EndWait()
-        Me.Refresh()
+        Me.Invoke(New MethodInvoker(AddressOf EndWaitAndRefresh))
 
     End Sub
 
