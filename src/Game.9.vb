@@ -366,6 +366,14 @@ Partial Class Game
         Dim w As Integer = Sizer.Right + 14
         SetListSizes()
         If McAnalyzeA.Checked Then w = DescBox.Left + DescBox.Width + 10
+        ' The menu bar, hidden only in compact mode, needs room for all its menus.
+        If FormBorderStyle <> FormBorderStyle.None Then
+            Dim menus As Integer = MenuStrip1.Padding.Horizontal
+            For Each it As ToolStripItem In MenuStrip1.Items
+                menus += it.GetPreferredSize(Size.Empty).Width
+            Next
+            w = Math.Max(w, menus)
+        End If
         ClientSize = New Size(w, Sizer.ClientHeight)
         Filters.SetTop(Sizer.Top - 40)
         For Each p As Led.Painter In LedPainter

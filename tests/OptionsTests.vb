@@ -1,0 +1,86 @@
+Imports System.IO
+
+''' <summary>
+''' The options and their settings file, grid sizes, compact mode and styles.
+''' </summary>
+Public Class OptionsTests
+
+    ''' <summary>
+    ''' Runs the test with the settings in a fresh application-data folder of its own.
+    ''' </summary>
+    Private Shared Sub WithAppData(ByVal test As Action(Of String))
+        Dim saved As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", folder)
+        Try
+            test(Path.Combine(folder, "SudoCue"))
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AcceptedOptionsAreReadBackByTheNextStart()
+        WithAppData(Sub(folder)
+                        Dim gd As Grid = NewGrid()
+                        gd.Tricks.SetEnabled(GetType(Tricks.XWing), False)
+                        Using dlg As New EditOptions(gd)
+                            Field(Of CheckBox)(dlg, "CopyGridLines").Checked = False
+                            Invoke(dlg, "ButtonAccept_Click", dlg, EventArgs.Empty)
+                        End Using
+                        Assert.True(File.Exists(Path.Combine(folder, "Settings.ini")))
+                        Dim other As Grid = NewGrid()
+                        Assert.False(other.Options.CopyGridLines)
+                        Assert.DoesNotContain(other.Tricks.EnabledItems.Cast(Of Tricks.Trick), Function(t) TypeOf t Is Tricks.XWing)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsFileWithABadValueStopsTheStart()
+        WithAppData(Sub(folder)
+                        Directory.CreateDirectory(folder)
+                        File.WriteAllText(Path.Combine(folder, "Settings.ini"), "GridSize=huge" & Environment.NewLine)
+                        Assert.Throws(Of FormatException)(Function() NewGrid())
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewSizeMeasuresGridAndWindowAgain()
+        Using frm As Game = NewGame()
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+            Dim height As Integer = frm.ClientSize.Height
+            gd.Options.GridSize = 0
+            gd.NewSize()
+            Assert.Equal(28, gd.Sizer.CellWidth)
+            Assert.Equal(26, gd.Cells(80).Painter.RectBack.Width)
+            Assert.Equal(gd.Sizer.CellLeft(8), gd.Cells(80).Painter.RectBack.Left)
+            Assert.Equal(gd.Sizer.ClientHeight, frm.ClientSize.Height)
+            Assert.True(frm.ClientSize.Height < height)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompactModeHidesTheMenuAndMovesTheGridUp()
+        Using frm As Game = NewGame()
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+            Invoke(frm, "MenuCompact_Click", frm, EventArgs.Empty)
+            Assert.Equal(FormBorderStyle.None, frm.FormBorderStyle)
+            Assert.Equal(42, gd.Sizer.Top)
+            Invoke(frm, "MenuCompact_Click", frm, EventArgs.Empty)
+            Assert.Equal(FormBorderStyle.FixedSingle, frm.FormBorderStyle)
+            Assert.Equal(42 + Field(Of MenuStrip)(frm, "MenuStrip1").Height, gd.Sizer.Top)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StyleChangeRestylesTheWindow()
+        Using frm As Game = NewGame()
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+            gd.Options.Style = 3
+            gd.RaiseOptionsChanged()
+            Assert.Equal(Color.FromArgb(200, 135, 60), Field(Of PictureBox)(frm, "PopupMenu").BackColor)
+            Assert.NotNull(frm.BackgroundImage)
+        End Using
+    End Sub
+
+End Class
