@@ -124,8 +124,7 @@ Partial Public Class Game
 
                 Dim puzzle As New Puzzle(line)
                 If puzzle.Format <> PuzzleFormat.Invalid Then
-                    ' This title also uses the culture's short date rather than ThisDate.
-                    Grid.PasteFromString(puzzle, "One-Trick Pony " & Today.ToShortDateString)
+                    Grid.PasteFromString(puzzle, "One-Trick Pony " & ThisDate())
                     SetMenuForMode()
                 End If
             End If
@@ -369,9 +368,7 @@ Partial Public Class Game
             Dim response As System.Net.WebResponse = request.GetResponse()
             Dim reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
 
-            ' This title uses the short date of the current culture, unlike the ThisDate titles,
-            ' so its format follows the user's locale.
-            Dim title As String = "Playr " & Today.ToShortDateString & " "
+            Dim title As String = "Playr " & ThisDate() & " "
             Select Case lvl
                 Case 1
                     title += "Easy"

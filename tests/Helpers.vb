@@ -71,4 +71,24 @@ Public Module Helpers
         Return frm.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
     End Function
 
+    ''' <summary>
+    ''' Runs action while a timer closes every message box it puts up, and returns their texts.
+    ''' </summary>
+    Public Function MessagesOf(ByVal action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Using tm As New Timer()
+            tm.Interval = 200
+            AddHandler tm.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If f.GetType().Name <> "MessageBoxForm" Then Continue For
+                                        texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                        f.Close()
+                                    Next
+                                End Sub
+            tm.Start()
+            action()
+        End Using
+        Return texts
+    End Function
+
 End Module
