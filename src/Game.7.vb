@@ -229,21 +229,17 @@ Partial Public Class Game
 
         Dim obj As Object = Clipboard.GetDataObject()
         Selection.Hide()
-        ' Alt+PrintScreen puts a picture of the active window on the clipboard, and SendWait lets
-        ' that keystroke be processed before the clipboard is read. The selection is hidden around
-        ' it so the highlight is not part of the picture.
-        SendKeys.SendWait("%{PRTSC}") 'Alt-PrintScreen
+        ' The window paints its client area into a picture, as it does on the screen. The
+        ' selection is hidden around it so the highlight is not part of the picture.
+        Dim Image As New Bitmap(ClientSize.Width, ClientSize.Height)
+        Using g As Graphics = Graphics.FromImage(Image)
+            PaintAll(g)
+        End Using
         Selection.Show()
 
-
-        Dim Image As Bitmap = CType(Clipboard.GetDataObject().GetData(GetType(Bitmap)), Bitmap)
-
-        '(xy values are relative to main form)
-        Dim Rect As Rectangle = RectangleToScreen(DisplayRectangle)
-        ' Window-relative origin of the grid. Example: Left = 200 and the client area starts at
-        ' screen x 208, so the border is 8; with Sizer.Left = 20, xStart = 28.
-        Dim xStart As Integer = Rect.Left - Left + Sizer.Left
-        Dim yStart As Integer = Rect.Top - Top + Sizer.Top
+        '(xy values are relative to the client area)
+        Dim xStart As Integer = Sizer.Left
+        Dim yStart As Integer = Sizer.Top
 
         ' This bitmap fixes the output size at the grid's size; every pixel is then overwritten
         ' from the window capture, shifted by xStart and yStart.

@@ -208,6 +208,16 @@ Public Class FileTests
         Assert.StartsWith("{379}", Collapsed(gd.GetCNCopy()))
     End Sub
 
+    <Fact>
+    Public Sub GridPictureIsCopied()
+        Using frm As Game = NewGame()
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+            gd.LoadFile(WriteFile(".sdk", Rows(Easy)), False)
+            ' Mono's clipboard gives no pictures back, so only the copy's message is checked.
+            Assert.Equal("Grid image copied to the clipboard", MessagesOf(Sub() Invoke(frm, "CopyGridImage")).Single())
+        End Using
+    End Sub
+
 #End Region
 
 #Region "Properties and Printing"
