@@ -183,12 +183,7 @@ Partial Public Class Grid
     ''' </summary>
     Private Sub PlayCurrentSetup()
         Dim su As Setup = Setups.Current
-        Dim givens As New Setup
-        For i As Integer = 0 To 80
-            If su.Status(i) = CellStatus.Given Then givens.Add(su.Contains(i)) Else givens.Add(-1)
-        Next
-        FillMode = DrawMode.Setup
-        LoadSetup(givens)
+        LoadGivens(su)
         If GivenCount = 0 OrElse Not StartPlayMode(LoadType.OpenFile) Then Return
         For i As Integer = 0 To 80
             If su.Status(i) <> CellStatus.Empty And su.Status(i) <> CellStatus.Given Then Cells(i).SetValue(Numbers.Item(su.Contains(i)), su.Status(i), Nothing)
@@ -197,6 +192,18 @@ Partial Public Class Grid
         For i As Integer = 0 To 80
             If Cells(i).Contains.IsNone And su.Marks(i) IsNot Nothing Then SetMarks(Cells(i), su.Marks(i))
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Sets up the givens of su alone, in setup mode.
+    ''' </summary>
+    Private Sub LoadGivens(ByVal su As Setup)
+        Dim givens As New Setup
+        For i As Integer = 0 To 80
+            If su.Status(i) = CellStatus.Given Then givens.Add(su.Contains(i)) Else givens.Add(-1)
+        Next
+        FillMode = DrawMode.Setup
+        LoadSetup(givens)
     End Sub
 
 #End Region

@@ -82,6 +82,7 @@ Partial Public Class Grid
             su.Add(g)
         Next
         ShowCurrentSetup(mode)
+        Changed = True
         If Not quiet Then SendMessage(CStr(before - GivenCount) & " givens removed")
     End Sub
 
@@ -115,6 +116,7 @@ Partial Public Class Grid
             If src.Status = CellStatus.Given Then su.Add(CSByte(digit(src.Contains.Index))) Else su.Add(-1)
         Next
         ShowCurrentSetup(FillMode)
+        Changed = True
     End Sub
 
     Private Shared Function Shuffled(ByVal rnd As Random, ByVal n As Integer) As Integer()
@@ -146,6 +148,7 @@ Partial Public Class Grid
             su.Add(CSByte(AscW(ch) - AscW("1"c)))
         Next
         ShowCurrentSetup(FillMode)
+        Changed = True
     End Sub
 
     ''' <summary>
@@ -158,7 +161,6 @@ Partial Public Class Grid
         Else
             PlayCurrentSetup()
         End If
-        Changed = True
     End Sub
 
 #End Region
@@ -230,15 +232,6 @@ Partial Public Class Grid
         Finally
             Quiet = False
         End Try
-    End Sub
-
-    Private Sub LoadGivens(ByVal su As Setup)
-        Dim givens As New Setup
-        For i As Integer = 0 To 80
-            If su.Status(i) = CellStatus.Given Then givens.Add(su.Contains(i)) Else givens.Add(-1)
-        Next
-        FillMode = DrawMode.Setup
-        LoadSetup(givens)
     End Sub
 
 #End Region

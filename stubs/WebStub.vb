@@ -3,16 +3,15 @@
 ' It listens on 127.0.0.1 and answers the program's requests, sent to it as to an HTTP proxy, with
 ' pages in the shape each loader of Game.8.vb reads. The puzzles come from the file it is given.
 
-Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
 
 ''' <summary>
-''' A small HTTP server that answers every request on a thread of its own.
+''' A small HTTP server.
 ''' </summary>
 Public Class WebStub
+    Inherits StubServer
 
-    Private ReadOnly Listener As TcpListener
     Private ReadOnly Puzzles As New List(Of String)
     Private ReadOnly Version As String
 
@@ -23,50 +22,34 @@ Public Class WebStub
     ''' a .sdm collection) and reports version as the latest release.
     ''' </summary>
     Public Sub New(ByVal port As Integer, ByVal puzzleFile As String, ByVal version As String)
+        MyBase.New(port)
         For Each line As String In File.ReadAllLines(puzzleFile)
             If line.Trim.Length = 81 Then Puzzles.Add(line.Trim.Replace("."c, "0"c))
         Next
         Me.Version = version
-        Listener = New TcpListener(IPAddress.Loopback, port)
-        Listener.Start()
-        Dim thr As New Threading.Thread(AddressOf Serve)
-        thr.IsBackground = True
-        thr.Start()
     End Sub
 
-    Public Sub [Stop]()
-        Listener.Stop()
-    End Sub
-
-    Private Sub Serve()
-        Try
-            Do
-                Using client As TcpClient = Listener.AcceptTcpClient()
-                    Dim stream As NetworkStream = client.GetStream()
-                    Dim reader As New StreamReader(stream, Encoding.ASCII)
-                    Dim request() As String = reader.ReadLine().Split(" "c)
-                    Dim host As String = ""
-                    Dim header As String = reader.ReadLine()
-                    Do While Not String.IsNullOrEmpty(header)
-                        If header.ToLower.StartsWith("host:") Then host = header.Substring(5).Trim
-                        header = reader.ReadLine()
-                    Loop
-                    ' A proxy request names the whole address; a direct one only the path.
-                    Dim url As String = request(1)
-                    If Not url.StartsWith("http://") Then url = "http://" & host & url
-                    Dim body As String = Page(New Uri(url))
-                    Dim status As String = If(body Is Nothing, "404 Not Found", "200 OK")
-                    If body Is Nothing Then body = "Not found"
-                    Dim data() As Byte = Encoding.UTF8.GetBytes(body)
-                    Dim head() As Byte = Encoding.ASCII.GetBytes("HTTP/1.0 " & status & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf & _
-                        "Content-Length: " & data.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
-                    stream.Write(head, 0, head.Length)
-                    stream.Write(data, 0, data.Length)
-                End Using
-            Loop
-        Catch ex As SocketException
-            ' Stop closes the listener, which ends the loop.
-        End Try
+    Protected Overrides Sub Answer(ByVal client As TcpClient)
+        Dim stream As NetworkStream = client.GetStream()
+        Dim reader As New StreamReader(stream, Encoding.ASCII)
+        Dim request() As String = reader.ReadLine().Split(" "c)
+        Dim host As String = ""
+        Dim header As String = reader.ReadLine()
+        Do While Not String.IsNullOrEmpty(header)
+            If header.ToLower.StartsWith("host:") Then host = header.Substring(5).Trim
+            header = reader.ReadLine()
+        Loop
+        ' A proxy request names the whole address; a direct one only the path.
+        Dim url As String = request(1)
+        If Not url.StartsWith("http://") Then url = "http://" & host & url
+        Dim body As String = Page(New Uri(url))
+        Dim status As String = If(body Is Nothing, "404 Not Found", "200 OK")
+        If body Is Nothing Then body = "Not found"
+        Dim data() As Byte = Encoding.UTF8.GetBytes(body)
+        Dim head() As Byte = Encoding.ASCII.GetBytes("HTTP/1.0 " & status & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf & _
+            "Content-Length: " & data.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+        stream.Write(head, 0, head.Length)
+        stream.Write(data, 0, data.Length)
     End Sub
 
 #End Region

@@ -5,9 +5,6 @@ Imports System.IO
 ''' </summary>
 Public Class FileTests
 
-    Private Const Easy As String = "530070000600195000098000060800060003400803001700020006060000280000419005000080079"
-    Private Const Second As String = "300200000000107000706030500070009080900020004010800050009040301000702000000008006"
-    Private Const Third As String = "005902800000010000700308002302000405050000060406000301500603004000070000008501900"
 
     ''' <summary>
     ''' Writes text to a new file with the given extension in a fresh folder.
@@ -27,10 +24,6 @@ Public Class FileTests
 
     Private Shared Function Collapsed(ByVal text As String) As String
         Return System.Text.RegularExpressions.Regex.Replace(text, " +", " ")
-    End Function
-
-    Private Shared Function Givens(ByVal gd As Grid) As String
-        Return String.Concat(gd.Cells.Select(Function(c) If(c.Status = CellStatus.Given, c.Contains.Symbol, "0")))
     End Function
 
 #Region "Loading and Saving"
@@ -197,7 +190,7 @@ Public Class FileTests
         gd.Options.CopyEmptyAsDots = False
         Assert.Equal(Easy, gd.GetStringCopy(CopyDataType.Givens))
         Assert.Equal("3", gd.GetStringCopy(CopyDataType.Filled).Substring(47, 1))
-        Assert.Equal("534678912672195348198342567859761423426853791713924856961537284287419635345286179", gd.GetStringCopy(CopyDataType.Solution))
+        Assert.Equal(Solution, gd.GetStringCopy(CopyDataType.Solution))
         ' The solver's first singles, all but the last round here, are merged in.
         Assert.Equal(80, gd.GetStringCopy(CopyDataType.Merged).Replace("0", "").Length)
         Dim marks As New Puzzle(gd.GetCandidateCopy())

@@ -5,14 +5,6 @@ Imports System.IO
 ''' </summary>
 Public Class GeneratorTests
 
-    Private Const Easy As String = "530070000600195000098000060800060003400803001700020006060000280000419005000080079"
-    Private Const Solution As String = "534678912672195348198342567859761423426853791713924856961537284287419635345286179"
-    Private Const Second As String = "300200000000107000706030500070009080900020004010800050009040301000702000000008006"
-    Private Const Third As String = "005902800000010000700308002302000405050000060406000301500603004000070000008501900"
-
-    Private Shared Function Givens(ByVal gd As Grid) As String
-        Return String.Concat(gd.Cells.Select(Function(c) If(c.Status = CellStatus.Given, c.Contains.Symbol, "0")))
-    End Function
 
     Private Shared Function Solved(ByVal gd As Grid) As String
         Return String.Concat(gd.Cells.Select(Function(c) CStr(c.Solution + 1)))

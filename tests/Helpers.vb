@@ -9,6 +9,18 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 Public Module Helpers
 
+    Public Const Easy As String = "530070000600195000098000060800060003400803001700020006060000280000419005000080079"
+    Public Const Second As String = "300200000000107000706030500070009080900020004010800050009040301000702000000008006"
+    Public Const Solution As String = "534678912672195348198342567859761423426853791713924856961537284287419635345286179"
+    Public Const Third As String = "005902800000010000700308002302000405050000060406000301500603004000070000008501900"
+
+    ''' <summary>
+    ''' The givens as 81 digits, 0 for any other cell.
+    ''' </summary>
+    Public Function Givens(ByVal gd As Grid) As String
+        Return String.Concat(gd.Cells.Select(Function(c) If(c.Status = CellStatus.Given, c.Contains.Symbol, "0")))
+    End Function
+
     Public Function NewGrid() As Grid
         Return New Grid(Nothing, New CellSelection())
     End Function
@@ -16,12 +28,15 @@ Public Module Helpers
     ''' <summary>
     ''' Enters the 81 characters of a puzzle as givens, digit by digit, as a user in setup mode does.
     ''' </summary>
+    Public Sub EnterGivens(ByVal gd As Grid, ByVal puzzle As String)
+        For i As Integer = 0 To 80
+            If puzzle(i) <> "0"c Then gd.DoMove(gd.Cells(i), Numbers.Item(AscW(puzzle(i)) - AscW("1"c)))
+        Next
+    End Sub
+
     Public Function SetupGrid(ByVal puzzle As String) As Grid
         Dim gd As Grid = NewGrid()
-        For i As Integer = 0 To 80
-            Dim d As Integer = AscW(puzzle(i)) - AscW("1"c)
-            If d >= 0 And d <= 8 Then gd.DoMove(gd.Cells(i), Numbers.Item(d))
-        Next
+        EnterGivens(gd, puzzle)
         Return gd
     End Function
 
@@ -38,6 +53,18 @@ Public Module Helpers
         End If
         Assert.True(gd.StartPlayMode(LoadType.PlaySetup))
         Return gd
+    End Function
+
+    ''' <summary>
+    ''' A Game whose puzzle was typed in setup mode and is now in play, with R6C3 selected.
+    ''' </summary>
+    Public Function PlayGame(ByVal puzzle As String) As Game
+        Dim frm As Game = NewGame()
+        Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+        EnterGivens(gd, puzzle)
+        Invoke(frm, "ToPlayMode")
+        gd.Selection.Select(gd.Locations(47))
+        Return frm
     End Function
 
     <DllImport("__Internal")>

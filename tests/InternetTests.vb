@@ -8,9 +8,6 @@ Imports Stubs
 ''' </summary>
 Public Class InternetTests
 
-    Private Const Easy As String = "530070000600195000098000060800060003400803001700020006060000280000419005000080079"
-    Private Const Second As String = "300200000000107000706030500070009080900020004010800050009040301000702000000008006"
-    Private Const Third As String = "005902800000010000700308002302000405050000060406000301500603004000070000008501900"
 
     Private Shared Function FreePort() As Integer
         Dim l As New Sockets.TcpListener(IPAddress.Loopback, 0)
@@ -39,10 +36,6 @@ Public Class InternetTests
             web.Stop()
         End Try
     End Sub
-
-    Private Shared Function Givens(ByVal gd As Grid) As String
-        Return String.Concat(gd.Cells.Select(Function(c) If(c.Status = CellStatus.Given, c.Contains.Symbol, "0")))
-    End Function
 
 #Region "Downloads"
 

@@ -3,27 +3,12 @@
 ''' </summary>
 Public Class PlayTests
 
-    Private Const Easy As String = "530070000600195000098000060800060003400803001700020006060000280000419005000080079"
-
-    ''' <summary>
-    ''' A Game in play mode on the easy puzzle, with R6C3 (empty, solution 3) selected.
-    ''' </summary>
-    Private Shared Function PlayGame() As Game
-        Dim frm As Game = NewGame()
-        Dim gd As Grid = Field(Of Grid)(frm, "Grid")
-        For i As Integer = 0 To 80
-            If Easy(i) <> "0"c Then gd.DoMove(gd.Cells(i), Numbers.Item(AscW(Easy(i)) - AscW("1"c)))
-        Next
-        Invoke(frm, "ToPlayMode")
-        gd.Selection.Select(gd.Locations(47))
-        Return frm
-    End Function
 
 #Region "Moves"
 
     <Fact>
     Public Sub MoveIsUndoneAndRedone()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Dim undo As Boolean, redo As Boolean
             AddHandler gd.UndoRedoChanged, Sub(u, r)
@@ -47,7 +32,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub GivenCannotBeChangedInPlayMode()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             gd.Selection.Select(gd.Locations(0))
             Invoke(frm, "NumberKeyPressed", Numbers.None)
@@ -57,7 +42,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub PlacementTakesMarksFromPeersUntilUndone()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Assert.True(gd.Cells(65).MarkupHash.Contains(2))
             Invoke(frm, "NumberKeyPressed", Numbers.Item(2))
@@ -71,7 +56,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub DigitThatRepeatsAPeerIsRefused()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Invoke(frm, "NumberKeyPressed", Numbers.Item(6))
             Assert.True(gd.Cells(47).Contains.IsNone)
@@ -81,7 +66,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub Pen2DigitsAreConfirmedOrErased()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Dim filled As Boolean
             AddHandler gd.PencilChanged, Sub(f) filled = f
@@ -106,7 +91,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub RestartReturnsToTheGivens()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Invoke(frm, "NumberKeyPressed", Numbers.Item(2))
             gd.Tools.SelectTool(ToolType.Markup)
@@ -126,7 +111,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub CompletingTheGridSaysSo()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Invoke(frm, "MenuSingles_Click", frm, EventArgs.Empty)
             Assert.True(gd.Completed)
@@ -140,7 +125,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub MarkIsToggledAndUndone()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             gd.Tools.SelectTool(ToolType.Markup)
             Invoke(frm, "TogglePencilmark", Numbers.Item(0))
@@ -152,7 +137,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub PopupDisablesAndEnablesMarks()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             gd.Selection.Append(gd.Locations(48), False)
             Dim sel As CellSelection = gd.Selection
@@ -174,7 +159,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub FilterWatchesTheCellsThatHoldTheDigit()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Invoke(frm, "ToggleFilter", Numbers.Item(2), False, False)
             Assert.Equal(ToolType.Watch, gd.Tools.Current)
@@ -187,7 +172,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub HatchToolHatchesAroundTheDigit()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             gd.Tools.SelectTool(ToolType.Hatch, Numbers.Item(4))
             Assert.True(gd.Cells(1).HatchedRow)
@@ -200,7 +185,7 @@ Public Class PlayTests
 
     <Fact>
     Public Sub RNViewMovePlacesInTheRightCell()
-        Using frm As Game = PlayGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Invoke(frm, "SelectView", GridView.RN, False)
             ' In the RN view, row 6 column 3 stands for digit 3 in row 6; key 3 puts it in column 3.

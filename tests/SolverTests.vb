@@ -3,7 +3,6 @@
 ''' </summary>
 Public Class SolverTests
 
-    Private Const Easy As String = "530070000600195000098000060800060003400803001700020006060000280000419005000080079"
 
     ''' <summary>
     ''' The placements and eliminations of the first round that used the trick with this code,
@@ -70,12 +69,8 @@ Public Class SolverTests
 
     <Fact>
     Public Sub StepPlacesTheHintedDigit()
-        Using frm As Game = NewGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
-            For i As Integer = 0 To 80
-                If Easy(i) <> "0"c Then gd.DoMove(gd.Cells(i), Numbers.Item(AscW(Easy(i)) - AscW("1"c)))
-            Next
-            Invoke(frm, "ToPlayMode")
             Invoke(frm, "MenuStep_Click", frm, EventArgs.Empty)
             Assert.Equal(CellStatus.Pen1, gd.Cells(47).Status)
             Assert.Equal("3", gd.Cells(47).Contains.Symbol)
@@ -123,12 +118,8 @@ Public Class SolverTests
 
     <Fact>
     Public Sub LogIsCopiedWithTheCaption()
-        Using frm As Game = NewGame()
+        Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
-            For i As Integer = 0 To 80
-                If Easy(i) <> "0"c Then gd.DoMove(gd.Cells(i), Numbers.Item(AscW(Easy(i)) - AscW("1"c)))
-            Next
-            Invoke(frm, "ToPlayMode")
             Invoke(frm, "CopyLogShort", frm, EventArgs.Empty)
             Dim lines() As String = Clipboard.GetText().Split(New String() {Environment.NewLine}, StringSplitOptions.None)
             Assert.Equal(52, lines.Length)
