@@ -31,6 +31,16 @@ Public Class PlayTests
     End Sub
 
     <Fact>
+    Public Sub InsertFillsASingle()
+        Using frm As Game = PlayGame(Easy)
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+            gd.Selection.Select(gd.Locations(40))
+            Invoke(frm, "AutoFill")
+            Assert.Equal("5", gd.Cells(40).Contains.Symbol)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GivenCannotBeChangedInPlayMode()
         Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
