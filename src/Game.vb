@@ -92,7 +92,7 @@ Partial Public Class Game
     Private Sizer As Sizer
 
     ' Updated by the Recent_Files object.
-    Private Recent As New RecentFiles("SudoCue", 4)          ' Most recently used files
+    Private Recent As New RecentFiles(Application.ProductName, 4) ' Most recently used files
 
     ' Colors
     Private BrushRCN As Brush

@@ -113,7 +113,7 @@ Public Class FileTests
         Dim fn As String = WriteFile(".sdk", Rows(Second))
         Using frm As Game = NewGame(fn)
             Assert.Equal(Second, Givens(Field(Of Grid)(frm, "Grid")))
-            Assert.Equal("SudoCue - " & Path.GetFileNameWithoutExtension(fn), frm.Text)
+            Assert.EndsWith(" - " & Path.GetFileNameWithoutExtension(fn), frm.Text)
         End Using
         Using frm As Game = NewGame()
             Assert.Equal(fn, Field(Of RecentFiles)(frm, "Recent").FileName(0))

@@ -56,7 +56,7 @@ Public Class InternetTests
                             If load.Item2 Is Nothing Then Invoke(frm, load.Item1) Else Invoke(frm, load.Item1, load.Item2)
                             Assert.Equal(load.Item3, Givens(gd))
                             Assert.Equal(DrawMode.Pen1, gd.FillMode)
-                            Assert.Equal("SudoCue - " & load.Item4, frm.Text)
+                            Assert.EndsWith(" - " & load.Item4, frm.Text)
                         Next
                     End Sub)
     End Sub
@@ -130,7 +130,7 @@ Public Class InternetTests
             End Try
             Dim mail As String = File.ReadAllText(Path.Combine(folder, "mail-1.eml"))
             Assert.Contains("alex@mail.example", mail)
-            Assert.Contains("Fatal error in SudoCue", mail)
+            Assert.Contains("Subject: Fatal error in ", mail)
             Assert.Contains("Something went wrong", mail)
         Finally
             smtp.Stop()

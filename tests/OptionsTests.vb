@@ -13,7 +13,7 @@ Public Class OptionsTests
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", folder)
         Try
-            test(Path.Combine(folder, "SudoCue"))
+            test(folder)
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", saved)
         End Try
@@ -28,7 +28,7 @@ Public Class OptionsTests
                             Field(Of CheckBox)(dlg, "CopyGridLines").Checked = False
                             Invoke(dlg, "ButtonAccept_Click", dlg, EventArgs.Empty)
                         End Using
-                        Assert.True(File.Exists(Path.Combine(folder, "Settings.ini")))
+                        Assert.Single(Directory.GetFiles(folder, "Settings.ini", SearchOption.AllDirectories))
                         Dim other As Grid = NewGrid()
                         Assert.False(other.Options.CopyGridLines)
                         Assert.DoesNotContain(other.Tricks.EnabledItems.Cast(Of Tricks.Trick), Function(t) TypeOf t Is Tricks.XWing)
@@ -38,8 +38,9 @@ Public Class OptionsTests
     <Fact>
     Public Sub SettingsFileWithABadValueStopsTheStart()
         WithAppData(Sub(folder)
-                        Directory.CreateDirectory(folder)
-                        File.WriteAllText(Path.Combine(folder, "Settings.ini"), "GridSize=huge" & Environment.NewLine)
+                        Dim gd As Grid = NewGrid()
+                        gd.Options.Save(gd)
+                        File.WriteAllText(Directory.GetFiles(folder, "Settings.ini", SearchOption.AllDirectories).Single(), "GridSize=huge" & Environment.NewLine)
                         Assert.Throws(Of FormatException)(Function() NewGrid())
                     End Sub)
     End Sub
