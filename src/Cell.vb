@@ -241,18 +241,19 @@ Public Class Cell
         If Me.Grid.Tools.Current = ToolType.Hatch AndAlso Me.Grid.Tools.Value Is can.Number Then Me.HatchSourceOff()
     End Sub
     ''' <summary>
-    ''' Needs Solution to hold a digit index. An already correct cell is left alone; an empty cell
-    ''' gets Pen1, and a wrong digit is overwritten as Correction. Peer candidates are not
+    ''' Needs SolverValue to hold a digit index. An already correct cell is left alone; an empty
+    ''' cell gets Pen1, and a wrong digit is replaced as Correction. Peer candidates are not
     ''' suppressed here; only their markers are toggled off where set.
     ''' </summary>
     Public Sub PlaceSolverValue()
-        If Me.Contains.Index = Me.Solution Then Exit Sub
+        If Me.Contains.Index = Me.SolverValue Then Exit Sub
         If Me.Contains.IsNone Then
             Me.Status = CellStatus.Pen1
         Else
+            Me.Grid.DecrementFillCount(Me.Status)
             Me.Status = CellStatus.Correction
         End If
-        Me.Contains = Numbers.Item(CInt(Me.Solution))
+        Me.Contains = Numbers.Item(CInt(Me.SolverValue))
         Dim can As Candidate = Me.Candidates(Me.Contains.Index)
         For Each mbr As UnitMember In can.Memberships
             mbr.Unit.Contains = Numbers.Item(mbr.HouseMember.Pos)

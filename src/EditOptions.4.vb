@@ -367,7 +367,7 @@ Partial Public Class EditOptions
 
     Private Sub Tricks_ItemCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles Tricks.ItemCheck
         If Tricks.SelectedIndex < 0 Then Return
-        Dim t As Tricks.Trick = DirectCast(Tricks.Items(Tricks.SelectedIndex), Tricks.Trick)
+        Dim t As Tricks.Trick = DirectCast(Tricks.Items(e.Index), Tricks.Trick)
         If t.CanDisable Then
             ' A trick that cannot be disabled has the new state forced back to Checked, so
             ' unticking it has no effect.
@@ -386,15 +386,15 @@ Partial Public Class EditOptions
         Dim t1 As Tricks.Trick = CType(Tricks.Items(idx1), Tricks.Trick)
         Dim ck1 As Boolean = Tricks.GetItemChecked(idx1)
         Dim ck2 As Boolean = Tricks.GetItemChecked(idx2)
+        Tricks.Items(idx1) = t2
+        Tricks.Items(idx2) = t1
         ' The checked state belongs to the list position, not to the item, so it is swapped here
-        ' by hand before the items trade places. Otherwise each trick would take over its
+        ' by hand after the items trade places. Otherwise each trick would take over its
         ' neighbour's check box.
         If ck1 <> ck2 Then
             Tricks.SetItemChecked(idx2, ck1)
             Tricks.SetItemChecked(idx1, ck2)
         End If
-        Tricks.Items(idx1) = t2
-        Tricks.Items(idx2) = t1
         ' IndexEdit holds the new order on the trick itself. The trick moving down gains one and
         ' the one moving up loses one, and Save commits the order on Accept.
         t1.IndexEdit += 1
@@ -410,12 +410,12 @@ Partial Public Class EditOptions
         Dim t1 As Tricks.Trick = CType(Tricks.Items(idx1), Tricks.Trick)
         Dim ck1 As Boolean = Tricks.GetItemChecked(idx1)
         Dim ck2 As Boolean = Tricks.GetItemChecked(idx2)
+        Tricks.Items(idx1) = t2
+        Tricks.Items(idx2) = t1
         If ck1 <> ck2 Then
             Tricks.SetItemChecked(idx2, ck1)
             Tricks.SetItemChecked(idx1, ck2)
         End If
-        Tricks.Items(idx1) = t2
-        Tricks.Items(idx2) = t1
         t1.IndexEdit += 1
         t2.IndexEdit -= 1
         Tricks.SelectedIndex = idx2

@@ -181,13 +181,13 @@ Partial Public Class Grid
 
     ''' <summary>
     ''' Solves the collection from puzzle pos on with dancing links: a line a puzzle with the
-    ''' givens and the solution (0 where there is none), separated by a semicolon.
+    ''' givens and the solution (81 zeros where there is no single one), separated by a semicolon.
     ''' </summary>
     Public Sub SaveQuickSolve(ByVal fileName As String, ByVal pos As Integer)
         RunBatch(fileName, pos, Function(su As Setup)
                                     LoadGivens(su)
-                                    Call New Generator(Me, Options.MaximumLevel, False, True).IsValid()
-                                    Return su.Text & ";" & String.Concat(Cells.Select(Function(c) CStr(c.Solution + 1)))
+                                    Dim valid As Boolean = GivenCount = su.Status.Count(Function(st) st = CellStatus.Given) AndAlso New Generator(Me, Options.MaximumLevel, False, True).IsValid()
+                                    Return su.Text & ";" & String.Concat(Cells.Select(Function(c) If(valid, CStr(c.Solution + 1), "0")))
                                 End Function)
     End Sub
 

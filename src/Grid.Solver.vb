@@ -117,7 +117,7 @@ Partial Public Class Grid
     ''' Fills in the digits that every solution agrees on, and says how many solutions there are.
     ''' </summary>
     Public Sub SolveAll()
-        Dim gen As New Generator(Me, Options.MaximumLevel, False, False)
+        Dim gen As New Generator(Me, Options.MaximumLevel, False, True)
         gen.ForcedSolve()
         UndoStack.Clear()
         RedoStack.Clear()

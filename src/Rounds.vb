@@ -77,13 +77,13 @@ Public Class Rounds
     End Property
 
     ''' <summary>
-    ''' Counts rounds up to Count - 1 whose trick is a single, stopping at the first other trick.
+    ''' Counts rounds up to Count whose trick is a single, stopping at the first other trick.
     ''' Rounds without a trick are skipped.
     ''' </summary>
     Public ReadOnly Property InitialSingles() As Integer
         Get
             Dim n As Integer
-            For i As Integer = 0 To Count - 1
+            For i As Integer = 0 To Count
                 If Not (Item(i).Trick Is Nothing) Then
                     If Not Item(i).Trick.IsSingle Then Return n
                     n += 1
@@ -96,7 +96,7 @@ Public Class Rounds
     Public ReadOnly Property GetScore() As Integer
         Get
             Dim n As Integer
-            For i As Integer = 0 To Count - 1
+            For i As Integer = 0 To Count
                 n += Item(i).Score
             Next i
             Return n
@@ -104,12 +104,12 @@ Public Class Rounds
     End Property
 
     ''' <summary>
-    ''' Highest MinLevel among the rounds before Current, or 0 when none has a trick.
+    ''' Highest MinLevel among the rounds up to Current, or 0 when none has a trick.
     ''' </summary>
     Public ReadOnly Property MinLevel() As Integer
         Get
             Dim n As Integer
-            For i As Integer = 0 To Count - 1
+            For i As Integer = 0 To Count
                 If Not (Item(i).Trick Is Nothing) Then
                     If Item(i).Trick.MinLevel > n Then n = Item(i).Trick.MinLevel
                 End If
@@ -121,7 +121,7 @@ Public Class Rounds
     Public ReadOnly Property Breath() As Integer
         Get
             Dim n As Integer
-            For i As Integer = 0 To Count - 1
+            For i As Integer = 0 To Count
                 n += Item(i).Alternatives
             Next i
             Return n

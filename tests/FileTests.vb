@@ -191,8 +191,8 @@ Public Class FileTests
         Assert.Equal(Easy, gd.GetStringCopy(CopyDataType.Givens))
         Assert.Equal("3", gd.GetStringCopy(CopyDataType.Filled).Substring(47, 1))
         Assert.Equal(Solution, gd.GetStringCopy(CopyDataType.Solution))
-        ' The solver's first singles, all but the last round here, are merged in.
-        Assert.Equal(80, gd.GetStringCopy(CopyDataType.Merged).Replace("0", "").Length)
+        ' The solver's first singles, every round here, are merged in.
+        Assert.Equal(81, gd.GetStringCopy(CopyDataType.Merged).Replace("0", "").Length)
         Dim marks As New Puzzle(gd.GetCandidateCopy())
         Assert.Equal(PuzzleFormat.Pencilmarks, marks.Format)
         gd.Options.CopyMarksWithBraces = True

@@ -95,7 +95,7 @@ Public Class GeneratorTests
         gd.SaveClassification(scl, 2)
         Dim rated() As String = File.ReadAllLines(scl)
         Assert.Equal(2, rated.Length)
-        Assert.StartsWith(Second & ";730;2;", rated(0))
+        Assert.StartsWith(Second & ";734;2;16;", rated(0))
         Assert.Contains(";N3=1", rated(0))
         Dim ssc As String = Path.ChangeExtension(sdm, ".ssc")
         gd.SaveQuickSolve(ssc, 1)
@@ -108,6 +108,17 @@ Public Class GeneratorTests
         Assert.Equal(3, File.ReadAllLines(canonical).Length)
         Assert.Equal(Easy, Givens(gd))
         Assert.Equal(DrawMode.Pen1, gd.FillMode)
+    End Sub
+
+    <Fact>
+    Public Sub QuickSolveWritesZerosWithoutASingleSolution()
+        Dim gd As Grid = NewGrid()
+        Dim sdm As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".sdm")
+        File.WriteAllLines(sdm, {Easy.Substring(0, 8) & "1" & Easy.Substring(9), "000000000" & Easy.Substring(9)})
+        gd.LoadFile(sdm, False)
+        Dim ssc As String = Path.ChangeExtension(sdm, ".ssc")
+        gd.SaveQuickSolve(ssc, 1)
+        Assert.All(File.ReadAllLines(ssc), Sub(l) Assert.EndsWith(";" & New String("0"c, 81), l))
     End Sub
 
 #End Region

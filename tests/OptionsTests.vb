@@ -36,6 +36,35 @@ Public Class OptionsTests
     End Sub
 
     <Fact>
+    Public Sub NoUniquenessLeavesTheSelectedTrickEnabled()
+        WithAppData(Sub(folder)
+                        Dim gd As Grid = NewGrid()
+                        Using dlg As New EditOptions(gd)
+                            Field(Of CheckedListBox)(dlg, "Tricks").SelectedIndex = gd.Tricks.Items.Cast(Of Tricks.Trick).Single(Function(t) TypeOf t Is Tricks.XWing).Index
+                            Invoke(dlg, "ButtonNoUniqueness_Click", dlg, EventArgs.Empty)
+                            Invoke(dlg, "ButtonAccept_Click", dlg, EventArgs.Empty)
+                        End Using
+                        Assert.Contains(gd.Tricks.EnabledItems.Cast(Of Tricks.Trick), Function(t) TypeOf t Is Tricks.XWing)
+                        Assert.DoesNotContain(gd.Tricks.EnabledItems.Cast(Of Tricks.Trick), Function(t) t.AssumesUniqueness)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MovedTrickKeepsItsState()
+        Using dlg As New EditOptions(NewGrid())
+            Dim list As CheckedListBox = Field(Of CheckedListBox)(dlg, "Tricks")
+            Dim idx As Integer = Enumerable.Range(1, list.Items.Count).First(Function(i) list.GetItemChecked(i) <> list.GetItemChecked(i - 1))
+            Dim moved As Boolean = list.GetItemChecked(idx)
+            list.SelectedIndex = idx
+            Invoke(dlg, "ButtonUp_Click", dlg, EventArgs.Empty)
+            Assert.Equal(moved, CType(list.Items(idx - 1), Tricks.Trick).EnabledEdit)
+            Assert.Equal(moved, list.GetItemChecked(idx - 1))
+            Assert.Equal(Not moved, CType(list.Items(idx), Tricks.Trick).EnabledEdit)
+            Assert.Equal(Not moved, list.GetItemChecked(idx))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SettingsFileWithABadValueStopsTheStart()
         WithAppData(Sub(folder)
                         Dim gd As Grid = NewGrid()

@@ -36,7 +36,8 @@ Public Class SolverTests
         Assert.Equal(30, gd.GivenCount)
         Assert.Equal(81, gd.SolveCount)
         Assert.False(gd.SolveFailed)
-        Assert.Equal(316, gd.SolverScore)
+        Assert.Equal(320, gd.SolverScore)
+        Assert.Equal(Enumerable.Range(1, gd.Rounds.Count).Sum(Function(i) gd.Rounds.Item(i).Score), gd.SolverScore)
         Assert.Equal("Easy", gd.Options.Level(gd.SolverScore))
     End Sub
 
@@ -87,6 +88,29 @@ Public Class SolverTests
         Assert.Equal(81, gd.FillCount)
         Assert.Equal("The puzzle has been solved", message)
         Assert.Null(gd.NextHint())
+    End Sub
+
+    <Fact>
+    Public Sub SolveAllCorrectsAWrongDigitAfterSolveFromHere()
+        Dim gd As Grid = PlayGrid(Easy)
+        Dim filled As Boolean = False
+        AddHandler gd.AllCellsFilled, Sub() filled = True
+        gd.DoMove(gd.Cells(2), Numbers.Item(0))
+        gd.ReSolve()
+        gd.SolveAll()
+        Assert.Equal("4", gd.Cells(2).Contains.Symbol)
+        Assert.Equal(81, gd.FillCount)
+        Assert.True(filled)
+    End Sub
+
+    <Fact>
+    Public Sub SolveAllLeavesTheCellsTheSolutionsDisagreeOn()
+        Dim gd As Grid = SetupGrid("000000000" & Easy.Substring(9))
+        Dim message As String = Nothing
+        AddHandler gd.ShowMessage, Sub(t) message = t
+        gd.SolveAll()
+        Assert.Equal("The puzzle has 2 solutions", message)
+        Assert.Equal(75, gd.FillCount)
     End Sub
 
     <Fact>
