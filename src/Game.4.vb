@@ -428,7 +428,7 @@ Partial Public Class Game
 
     ' A file drop list takes precedence over text, and only one file with a listed extension
     ' counts; the extension is lowercased, so ".SDK" matches too.
-    If Clipboard.ContainsFileDropList Then    'Check whether the clipboard contains a file
+    If Clipboard.ContainsFileDropList AndAlso Clipboard.GetFileDropList IsNot Nothing Then    'Check whether the clipboard contains a file
       Dim files As Specialized.StringCollection = Clipboard.GetFileDropList
       If files.Count = 1 Then           'Only accept a single file
         Select Case Path.GetExtension(files(0)).ToLower
@@ -539,7 +539,7 @@ Partial Public Class Game
         Case ClipboardFormat.PuzzleFiles
           ' The clipboard is read again because it may have changed since CheckClipBoardDataFormat
           ' ran.
-          If Clipboard.ContainsFileDropList Then    'Check whether the clipboard contains a file
+          If Clipboard.ContainsFileDropList AndAlso Clipboard.GetFileDropList IsNot Nothing Then    'Check whether the clipboard contains a file
             Dim files As Specialized.StringCollection = Clipboard.GetFileDropList
             If files.Count = 1 Then           'Only accept a single file
               Select Case Path.GetExtension(files(0)).ToLower
@@ -620,7 +620,7 @@ Partial Public Class Game
           End If
 
         Case ClipboardFormat.PuzzleFiles
-          If Clipboard.ContainsFileDropList Then    'Check whether the clipboard contains a file
+          If Clipboard.ContainsFileDropList AndAlso Clipboard.GetFileDropList IsNot Nothing Then    'Check whether the clipboard contains a file
             Dim files As Specialized.StringCollection = Clipboard.GetFileDropList
             If files.Count = 1 Then           'Only accept a single file
               Select Case Path.GetExtension(files(0)).ToLower

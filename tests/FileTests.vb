@@ -22,6 +22,17 @@ Public Class FileTests
         Return Enumerable.Range(0, 9).Select(Function(r) puzzle.Substring(r * 9, 9).Replace("0", ".")).ToArray()
     End Function
 
+    ''' <summary>
+    ''' Puts text on the clipboard from another X client, as another application does.
+    ''' </summary>
+    Private Shared Sub XClip(ByVal text As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -i") With {.UseShellExecute = False, .RedirectStandardInput = True})
+            p.StandardInput.Write(text)
+            p.StandardInput.Close()
+            p.WaitForExit()
+        End Using
+    End Sub
+
     Private Shared Function Collapsed(ByVal text As String) As String
         Return System.Text.RegularExpressions.Regex.Replace(text, " +", " ")
     End Function
@@ -173,6 +184,15 @@ Public Class FileTests
             Assert.Equal(3, gd.Setups.Count)
             Assert.Equal(Third, Givens(gd))
             Assert.Equal(Third, gd.Setups.Item(0).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextOfAnotherApplicationIsPasted()
+        XClip(Easy)
+        Using frm As Game = NewGame()
+            Invoke(frm, "Paste")
+            Assert.Equal(Easy, Givens(Field(Of Grid)(frm, "Grid")))
         End Using
     End Sub
 
