@@ -22,8 +22,7 @@ Public Class Hash
                 Contains(h) = False : IndexOf(h) = -1
             End If
         Next
-        ' An empty set (SumOfValues = 0) leaves Members unallocated.
-        If Count > 0 Then ReDim Members(Count - 1)
+        ReDim Members(Count - 1)
         ' Groups counts how many of the three bit triples are non-empty, e.g. Index 9 (bits 0 and
         ' 3) gives Groups = 2.
         Groups = 0

@@ -92,6 +92,18 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub CellsWithoutMarksAreCopiedAndSaved()
+        Dim sdx() As String = Rows(Easy).Select(Function(r) String.Join(" ", r.Select(Function(ch) If(ch = "."c, "{}", CStr(ch))))).ToArray()
+        Dim gd As Grid = NewGrid()
+        gd.LoadFile(WriteFile(".sdx", sdx), False)
+        gd.Options.CopyMarksWithBraces = True
+        Assert.StartsWith("5 3 {} | {} 7 {}", Collapsed(gd.GetCandidateCopy()))
+        Dim fn As String = Path.ChangeExtension(Path.GetTempFileName(), ".sdx")
+        gd.SaveFile(fn)
+        Assert.Equal(sdx, File.ReadAllLines(fn))
+    End Sub
+
+    <Fact>
     Public Sub FileIsAppendedToTheCollection()
         Dim gd As Grid = NewGrid()
         gd.LoadFile(WriteFile(".sdk", Rows(Easy)), False)
