@@ -730,8 +730,9 @@ Partial Public Class Game
     Try
       ' Nothing is saved when StartPlayMode returns False.
       If Grid.StartPlayMode(LoadType.SaveSetup) Then
-        ' A puzzle that was saved before is written back to its own file without a dialog.
-        If Grid.Saved Then
+        ' A puzzle that was saved before is written back to its own file without a dialog, a
+        ' collection only to a collection file.
+        If Grid.Saved And (Grid.Setups.Count = 1 Or Path.GetExtension(Grid.Filename).ToLower = ".sdm") Then
           Grid.SaveFile(Grid.Filename)    'Save File
           SetMenuAfterSave()
         Else

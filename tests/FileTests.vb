@@ -114,6 +114,20 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub AppendedPuzzlesAreSavedAsACollection()
+        Using frm As Game = NewGame(WriteFile(".sdk", Rows(Easy)))
+            Invoke(frm, "AppendFile", WriteFile(".sdm", Second, Third))
+            Using tm As New Timer()
+                tm.Interval = 200
+                AddHandler tm.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot frm).ToList().ForEach(Sub(f) f.Close())
+                tm.Start()
+                Invoke(frm, "Save")
+            End Using
+            Assert.Equal("Save Sudoku Collection", Field(Of SaveFileDialog)(frm, "SaveFileDialog").Title)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CollectionIsWalkedAndShortened()
         Using frm As Game = NewGame()
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
