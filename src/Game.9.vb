@@ -342,6 +342,7 @@ Partial Class Game
 
     Private Sub Grid_IndexChanged() Handles Grid.IndexChanged
         DoRedrawStatus = True
+        SetMenuForCollection()
         DoRedraw(False)
     End Sub
 

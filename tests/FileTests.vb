@@ -146,6 +146,18 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub NextFollowsAppendAndRemove()
+        Using frm As Game = NewGame(WriteFile(".sdk", Rows(Easy)))
+            Dim nxt As ToolStripMenuItem = Field(Of ToolStripMenuItem)(frm, "McNextA")
+            Invoke(frm, "AppendFile", WriteFile(".sdm", Second, Third))
+            Assert.True(nxt.Enabled)
+            Invoke(frm, "Navigate", 1)
+            Invoke(frm, "DeleteCurrent")
+            Assert.False(nxt.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CommandLineFileIsOpenedAndRemembered()
         Dim fn As String = WriteFile(".sdk", Rows(Second))
         Using frm As Game = NewGame(fn)
