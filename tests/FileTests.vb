@@ -22,6 +22,17 @@ Public Class FileTests
         Return Enumerable.Range(0, 9).Select(Function(r) puzzle.Substring(r * 9, 9).Replace("0", ".")).ToArray()
     End Function
 
+    ''' <summary>
+    ''' Puts text on the clipboard from another X client, as another application does.
+    ''' </summary>
+    Private Shared Sub XClip(ByVal text As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -i") With {.UseShellExecute = False, .RedirectStandardInput = True})
+            p.StandardInput.Write(text)
+            p.StandardInput.Close()
+            p.WaitForExit()
+        End Using
+    End Sub
+
     Private Shared Function Collapsed(ByVal text As String) As String
         Return System.Text.RegularExpressions.Regex.Replace(text, " +", " ")
     End Function
@@ -81,6 +92,18 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub CellsWithoutMarksAreCopiedAndSaved()
+        Dim sdx() As String = Rows(Easy).Select(Function(r) String.Join(" ", r.Select(Function(ch) If(ch = "."c, "{}", CStr(ch))))).ToArray()
+        Dim gd As Grid = NewGrid()
+        gd.LoadFile(WriteFile(".sdx", sdx), False)
+        gd.Options.CopyMarksWithBraces = True
+        Assert.StartsWith("5 3 {} | {} 7 {}", Collapsed(gd.GetCandidateCopy()))
+        Dim fn As String = Path.ChangeExtension(Path.GetTempFileName(), ".sdx")
+        gd.SaveFile(fn)
+        Assert.Equal(sdx, File.ReadAllLines(fn))
+    End Sub
+
+    <Fact>
     Public Sub FileIsAppendedToTheCollection()
         Dim gd As Grid = NewGrid()
         gd.LoadFile(WriteFile(".sdk", Rows(Easy)), False)
@@ -88,6 +111,20 @@ Public Class FileTests
         Assert.Equal(3, gd.Setups.Count)
         Assert.True(gd.Changed)
         Assert.Equal(Easy, Givens(gd))
+    End Sub
+
+    <Fact>
+    Public Sub AppendedPuzzlesAreSavedAsACollection()
+        Using frm As Game = NewGame(WriteFile(".sdk", Rows(Easy)))
+            Invoke(frm, "AppendFile", WriteFile(".sdm", Second, Third))
+            Using tm As New Timer()
+                tm.Interval = 200
+                AddHandler tm.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot frm).ToList().ForEach(Sub(f) f.Close())
+                tm.Start()
+                Invoke(frm, "Save")
+            End Using
+            Assert.Equal("Save Sudoku Collection", Field(Of SaveFileDialog)(frm, "SaveFileDialog").Title)
+        End Using
     End Sub
 
     <Fact>
@@ -105,6 +142,18 @@ Public Class FileTests
             Assert.Equal(Third, Givens(gd))
             gd.GotoSetup(-1)
             Assert.Equal(Easy, Givens(gd))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NextFollowsAppendAndRemove()
+        Using frm As Game = NewGame(WriteFile(".sdk", Rows(Easy)))
+            Dim nxt As ToolStripMenuItem = Field(Of ToolStripMenuItem)(frm, "McNextA")
+            Invoke(frm, "AppendFile", WriteFile(".sdm", Second, Third))
+            Assert.True(nxt.Enabled)
+            Invoke(frm, "Navigate", 1)
+            Invoke(frm, "DeleteCurrent")
+            Assert.False(nxt.Enabled)
         End Using
     End Sub
 
@@ -173,6 +222,15 @@ Public Class FileTests
             Assert.Equal(3, gd.Setups.Count)
             Assert.Equal(Third, Givens(gd))
             Assert.Equal(Third, gd.Setups.Item(0).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextOfAnotherApplicationIsPasted()
+        XClip(Easy)
+        Using frm As Game = NewGame()
+            Invoke(frm, "Paste")
+            Assert.Equal(Easy, Givens(Field(Of Grid)(frm, "Grid")))
         End Using
     End Sub
 
