@@ -380,6 +380,10 @@ Partial Public Class Grid
         Dim um As New UserMove
         If nbr.IsNone Then
             um.AddClearance(cel)
+        ElseIf cel.Candidates(nbr.Index).PlacedPeers > If(cel.Contains.IsFilled, 1, 0) Then
+            ' Refused as Cell.SetValue would refuse it once the old digit, which counts as a peer,
+            ' is cleared; refused here, the cell keeps its digit and no move is kept.
+            SendMessage("Digit " & nbr.Symbol & " cannot be placed in " & cel.Name)
         ElseIf FillMode = DrawMode.Setup Then
             um.AddPlacement(cel, nbr, CellStatus.Given)
         Else

@@ -71,6 +71,12 @@ Public Class PlayTests
             Invoke(frm, "NumberKeyPressed", Numbers.Item(6))
             Assert.True(gd.Cells(47).Contains.IsNone)
             Assert.Equal("Digit 7 cannot be placed in R6C3", Field(Of String)(frm, "StatusMessage"))
+            Assert.False(gd.GameInProgress)
+            Invoke(frm, "NumberKeyPressed", Numbers.Item(2))
+            Invoke(frm, "NumberKeyPressed", Numbers.Item(6))
+            Assert.Equal("3", gd.Cells(47).Contains.Symbol)
+            gd.Undo()
+            Assert.True(gd.Cells(47).Contains.IsNone)
         End Using
     End Sub
 
