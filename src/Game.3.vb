@@ -387,8 +387,8 @@ Partial Public Class Game
         ' The guard is taken before the change and released only after it.
         If MustWait("Change Variant Type") Then Exit Sub
 
-        ChangeVariation(vt)
         StatusMessage = Nothing
+        ChangeVariation(vt)
 
         EndWait()
         DoRedraw(True)

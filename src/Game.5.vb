@@ -87,12 +87,11 @@ Partial Public Class Game
             ResetView()
             StatusMessage = "Opening file, please wait..."
             ' The form is repainted before the load blocks it, so the status message is visible
-            ' while the file is read.
+            ' while the file is read; it is cleared before the load, which may report a refusal.
             Me.Refresh()
+            StatusMessage = Nothing
 
             Grid.LoadFile(OpenFileDialog.FileName, append)
-
-            StatusMessage = Nothing
 
             SetMenuForMode()
             SetMenuAfterSave()

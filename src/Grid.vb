@@ -88,6 +88,10 @@ Partial Public Class Grid
     ''' Set while the grid rebuilds itself, so the many steps of a replay raise no events.
     ''' </summary>
     Private Quiet As Boolean
+    ''' <summary>
+    ''' The last message sent while Quiet; LoadSetup shows it once the grid is rebuilt.
+    ''' </summary>
+    Private QuietMessage As String
     Private UndoStack As New Stack(Of UserMove)
     Private RedoStack As New Stack(Of UserMove)
 
@@ -269,6 +273,7 @@ Partial Public Class Grid
     Private Sub LoadSetup(ByVal su As Setup, Optional ByVal keepMoves As Boolean = False)
         Dim wasQuiet As Boolean = Quiet
         Quiet = True
+        QuietMessage = Nothing
         ResetSolver()
         zzFillCount = 0
         zzGivenCount = 0
@@ -293,6 +298,7 @@ Partial Public Class Grid
         End If
         Quiet = wasQuiet
         If Quiet Then Return
+        If QuietMessage IsNot Nothing Then RaiseEvent ShowMessage(QuietMessage)
         RaiseEvent UndoRedoChanged(UndoStack.Count > 0, RedoStack.Count > 0)
         RaiseEvent FillCountChanged()
         RaiseEvent PencilChanged(Pen2Count > 0)
@@ -616,7 +622,7 @@ Partial Public Class Grid
     End Sub
 
     Public Sub SendMessage(ByVal text As String)
-        If Not Quiet Then RaiseEvent ShowMessage(text)
+        If Not Quiet Then RaiseEvent ShowMessage(text) Else QuietMessage = text
     End Sub
 
 #End Region

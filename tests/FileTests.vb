@@ -143,6 +143,19 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub RefusedGivenInAFileIsReported()
+        Dim fn As String = WriteFile(".sdk", Rows(Easy.Substring(0, 8) & "5" & Easy.Substring(9)))
+        Using frm As Game = NewGame(fn)
+            Assert.Equal("Digit 5 cannot be placed in R1C9", Field(Of String)(frm, "StatusMessage"))
+        End Using
+        Using frm As Game = NewGame()
+            Invoke(frm, "OpenFile", fn)
+            Assert.Equal("Digit 5 cannot be placed in R1C9", Field(Of String)(frm, "StatusMessage"))
+            Assert.Equal(30, Field(Of Grid)(frm, "Grid").FillCount)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CollectionLineThatIsNoPuzzleIsRefused()
         Dim gd As Grid = NewGrid()
         Dim ex As FileDataErrorException = Assert.Throws(Of FileDataErrorException)(Sub() gd.LoadFile(WriteFile(".sdm", Easy, "12345", Third), False))

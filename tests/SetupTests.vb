@@ -90,6 +90,15 @@ Public Class SetupTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub VariationReportsARefusedGiven()
+        Using frm As Game = PlayGame(Easy)
+            Invoke(frm, "SetVariation", Variation.Disjoint)
+            Assert.Equal(27, Field(Of Grid)(frm, "Grid").GivenCount)
+            Assert.Equal("Digit 5 cannot be placed in R8C9", Field(Of String)(frm, "StatusMessage"))
+        End Using
+    End Sub
+
 #End Region
 
 End Class
