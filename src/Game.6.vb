@@ -517,6 +517,7 @@ Partial Public Class Game
                 Else
                     ' With any other tool the hatch tool is selected for the digit in this cell.
                     Tools.SelectTool(ToolType.Hatch, c.Contains)
+                    DoRedraw()
                 End If
                 Return
             End If
