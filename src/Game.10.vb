@@ -274,10 +274,14 @@ Partial Public Class Game
     End If
   End Sub
   Private Sub SystemTrayIcon_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SystemTrayIcon.DoubleClick
+    ' Under Mono the window that ShowInTaskbar recreated reads Normal while still minimized, so
+    ' the test skips it; Resize, raised again, brings it back through Game_Resize.
     If WindowState = FormWindowState.Minimized Then WindowState = FormWindowState.Normal
+    OnResize(e)
   End Sub
   Private Sub TrayMenuRestore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrayRestore.Click
     If WindowState = FormWindowState.Minimized Then WindowState = FormWindowState.Normal
+    OnResize(e)
   End Sub
   Private Sub TrayMenuExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrayExit.Click
     Close()
