@@ -71,6 +71,12 @@ Public Class PlayTests
             Invoke(frm, "NumberKeyPressed", Numbers.Item(6))
             Assert.True(gd.Cells(47).Contains.IsNone)
             Assert.Equal("Digit 7 cannot be placed in R6C3", Field(Of String)(frm, "StatusMessage"))
+            Assert.False(gd.GameInProgress)
+            Invoke(frm, "NumberKeyPressed", Numbers.Item(2))
+            Invoke(frm, "NumberKeyPressed", Numbers.Item(6))
+            Assert.Equal("3", gd.Cells(47).Contains.Symbol)
+            gd.Undo()
+            Assert.True(gd.Cells(47).Contains.IsNone)
         End Using
     End Sub
 
@@ -190,6 +196,19 @@ Public Class PlayTests
             Assert.True(gd.Cells(0).HatchSource)
             gd.Tools.SelectTool(ToolType.None)
             Assert.False(gd.Cells(1).Hatched)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ControlRightClickShowsTheHatchAtOnce()
+        Using frm As Game = PlayGame(Easy)
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+            Dim rb As Rectangle = gd.Cells(0).Painter.RectBack
+            Invoke(frm, "Form1_MouseDown", frm, New MouseEventArgs(MouseButtons.None, 1, rb.X + 2, rb.Y + 2, 0))
+            Invoke(frm, "MouseRightControlClick")
+            Assert.Equal(ToolType.Hatch, gd.Tools.Current)
+            ' The grid is painted at once, not left for a later repaint.
+            Assert.False(Field(Of Boolean)(frm, "DoRedrawGrid"))
         End Using
     End Sub
 
