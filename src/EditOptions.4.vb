@@ -307,7 +307,7 @@ Partial Public Class EditOptions
             ' others keep their state.
             If t.AssumesUniqueness And t.EnabledEdit Then
                 t.EnabledEdit = False
-                Tricks.SetItemChecked(t.Index, False)
+                Tricks.SetItemChecked(t.IndexEdit, False)
             End If
         Next
     End Sub
@@ -319,7 +319,7 @@ Partial Public Class EditOptions
             ' ItemCheck.
             If t.EnabledEdit <> t.DefaultEnabled Then
                 t.EnabledEdit = t.DefaultEnabled
-                Tricks.SetItemChecked(t.Index, t.DefaultEnabled)
+                Tricks.SetItemChecked(t.IndexEdit, t.DefaultEnabled)
             End If
         Next
     End Sub
@@ -560,7 +560,7 @@ Partial Public Class EditOptions
         For Each t In Grid.Tricks.Items
             If Not t.EnabledEdit Then
                 t.EnabledEdit = True
-                Tricks.SetItemChecked(t.Index, True)
+                Tricks.SetItemChecked(t.IndexEdit, True)
             End If
         Next
     End Sub

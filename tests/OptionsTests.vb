@@ -39,12 +39,24 @@ Public Class OptionsTests
     Public Sub NoUniquenessLeavesTheSelectedTrickEnabled()
         WithAppData(Sub(folder)
                         Dim gd As Grid = NewGrid()
+                        Dim kept As Tricks.Trick
                         Using dlg As New EditOptions(gd)
-                            Field(Of CheckedListBox)(dlg, "Tricks").SelectedIndex = gd.Tricks.Items.Cast(Of Tricks.Trick).Single(Function(t) TypeOf t Is Tricks.XWing).Index
+                            ' The selected trick is moved down below one that assumes uniqueness first,
+                            ' so its row no longer matches the order the dialog opened with.
+                            Dim list As CheckedListBox = Field(Of CheckedListBox)(dlg, "Tricks")
+                            Dim rows As IEnumerable(Of Tricks.Trick) = list.Items.Cast(Of Tricks.Trick)
+                            Dim idx As Integer = Enumerable.Range(0, list.Items.Count - 3).First(Function(i) rows(i).EnabledEdit AndAlso Not rows(i).AssumesUniqueness AndAlso rows(i + 1).EnabledEdit AndAlso rows(i + 1).AssumesUniqueness)
+                            kept = rows(idx)
+                            list.SelectedIndex = idx
+                            Invoke(dlg, "ButtonDown_Click", dlg, EventArgs.Empty)
+                            Invoke(dlg, "ButtonNoUniqueness_Click", dlg, EventArgs.Empty)
+                            Assert.All(Enumerable.Range(0, list.Items.Count), Sub(i) Assert.Equal(rows(i).EnabledEdit, list.GetItemChecked(i)))
+                            Invoke(dlg, "ButtonRestore_Click", dlg, EventArgs.Empty)
+                            Assert.All(Enumerable.Range(0, list.Items.Count), Sub(i) Assert.Equal(rows(i).DefaultEnabled, list.GetItemChecked(i)))
                             Invoke(dlg, "ButtonNoUniqueness_Click", dlg, EventArgs.Empty)
                             Invoke(dlg, "ButtonAccept_Click", dlg, EventArgs.Empty)
                         End Using
-                        Assert.Contains(gd.Tricks.EnabledItems.Cast(Of Tricks.Trick), Function(t) TypeOf t Is Tricks.XWing)
+                        Assert.Contains(kept, gd.Tricks.EnabledItems.Cast(Of Tricks.Trick))
                         Assert.DoesNotContain(gd.Tricks.EnabledItems.Cast(Of Tricks.Trick), Function(t) t.AssumesUniqueness)
                     End Sub)
     End Sub
