@@ -102,17 +102,20 @@ Public Class CellSelection
             Dim c1 As Integer = T.ColIndex
             Dim c2 As Integer = loc.ColIndex
             If c1 > c2 Then c1 = loc.ColIndex : c2 = T.ColIndex
+            Dim Dropped As New List(Of Location)
             For Each cx As Location In Locations
                 If cx.RowIndex < r1 Or cx.RowIndex > r2 Or cx.ColIndex < c1 Or cx.ColIndex > c2 Then
                     cx.Selection = SelectionType.None
                     RemovedLocations.Add(cx)
+                    Dropped.Add(cx)
                 End If
             Next cx
             ' Removal happens in a separate loop because removing from Locations inside its own
             ' For Each would throw.
-            For Each cx As Location In RemovedLocations
+            For Each cx As Location In Dropped
                 Locations.Remove(cx)
             Next cx
+            If Not Locations.Contains(Current) Then Current = T : T.Selection = SelectionType.Focus
             For i As Integer = r1 To r2
                 For j As Integer = c1 To c2
                     ' Grid locations are stored row-major.

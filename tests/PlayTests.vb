@@ -169,6 +169,21 @@ Public Class PlayTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ShiftClickKeepsTheFocusInTheSelection()
+        Using frm As Game = PlayGame(Easy)
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+            Dim sel As CellSelection = gd.Selection
+            ' Shift+Right, then a shift-click two rows down that leaves R6C4 out of the rectangle.
+            sel.Append(gd.Locations(48), True)
+            sel.Append(gd.Locations(56), False)
+            Assert.True(sel.Locations.Contains(sel.Current))
+            Invoke(frm, "NumberKeyPressed", Numbers.Item(4))
+            Assert.Equal("5", gd.Cells(47).Contains.Symbol)
+            Assert.True(gd.Cells(48).Contains.IsNone)
+        End Using
+    End Sub
+
 #End Region
 
 #Region "Tools and Views"
