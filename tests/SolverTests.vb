@@ -207,6 +207,17 @@ Public Class SolverTests
     End Sub
 
     <Fact>
+    Public Sub ColorWingKeepsEveryExclusion()
+        Dim gd As Grid = SetupGrid("500608902602095348008002067000760003420053090703924806960537084287409035300286070")
+        For Each t As Tricks.Trick In gd.Tricks.Items
+            t.Enabled = TypeOf t Is Tricks.ColorWing
+        Next
+        gd.Tricks.Initialized()
+        Assert.True(gd.StartPlayMode(LoadType.PlaySetup))
+        Assert.Equal("R4C8-1", FirstStep(gd, "MC"))
+    End Sub
+
+    <Fact>
     Public Sub AlmostLockedSetsEliminate()
         Assert.Equal("R8C4-2", FirstStep(PlayGrid("054006000360100000100050000010020007008307900700040080000090006000008094000400310", True), "AL"))
     End Sub

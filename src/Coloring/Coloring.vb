@@ -135,7 +135,7 @@ Namespace Coloring
     Public Class Exclusions
         Private Analyzer As Analyzer
         ''' <summary>
-        ''' 41 slots made once and reused; Clear only resets Count.
+        ''' Slots made once and reused, growing when full; Clear only resets Count.
         ''' </summary>
         Public Item(40) As Exclusion
         Public Count As Integer
@@ -169,6 +169,14 @@ Namespace Coloring
         'returns true if they eliminate each other
         Public Function Add(ByVal entry1 As Entry, ByVal entry2 As Entry, ByVal direct As Boolean) As Boolean
             Dim n As Integer
+
+            If Count >= Item.Length Then
+                Dim old As Integer = Item.Length
+                ReDim Preserve Item(old * 2 - 1)
+                For i As Integer = old To Item.Length - 1
+                    Item(i) = New Exclusion
+                Next
+            End If
 
             ' A colour excluding both another colour and its opposite must be false, so it is
             ' eliminated. A repeated pair only upgrades Direct.
