@@ -95,7 +95,7 @@ Public Class Form1
                     cl = Grid.Options.ColorValueAvailable
                 End If
             Else
-                If Grid.SelectedCell.Values(v).Status = CandidateStatus.Eliminated Then
+                If Grid.SelectedCell.Values(v).Status = CandidateStatus.Available OrElse Grid.SelectedCell.Values(v).Status = CandidateStatus.Eliminated Then
                     cl = Grid.Options.ColorValueAvailable
                 End If
             End If
@@ -358,6 +358,7 @@ Public Class Form1
                     b1.SetPixel(j, i, bmp.GetPixel(j + x1, i + y1))
                 Next
             Next
+            bmp.Dispose()
 
             If Grid.Options.CopyImageJpg Then
                 Clipboard.SetDataObject(obj)
@@ -368,6 +369,7 @@ Public Class Form1
                     FileName = Path.GetFileNameWithoutExtension(Grid.Filename) + ".jpg"
                 End If
                 b1.Save(FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
+                b1.Dispose()
             Else
                 Clipboard.SetDataObject(CType(b1, Object))
             End If
@@ -1510,8 +1512,10 @@ Public Class Form1
             title = title & " (" & Grid.Setups.Pos.ToString & ")"
         End If
         e.Graphics.DrawString("Sudo Cue", fnt, Brushes.Black, 20, 20)
+        fnt.Dispose()
         fnt = New Font("Arial", 11, FontStyle.Regular)
         e.Graphics.DrawString(title, fnt, Brushes.Black, 120, 21)
+        fnt.Dispose()
         fnt = New Font("Courier", 16, FontStyle.Regular)
         ' Each cell is 34 px and each box 102 px. The boxes start at 24 + 103 * index, so box
         ' column 1 starts at 127. The outer frame is (102 + 2) * 3 = 312 px square.
@@ -1549,6 +1553,7 @@ Public Class Form1
             Next
         Next
         pn.Dispose()
+        fnt.Dispose()
         ' The puzzle always fits on a single page.
         e.HasMorePages = False
     End Sub
