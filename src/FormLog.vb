@@ -66,11 +66,11 @@ Public Class FormLog
             End If
 
             If Me.RowFilter >= 0 Then
-                display = display And entry.Highlights.InRow(RowFilter)
+                display = display AndAlso entry.Highlights IsNot Nothing AndAlso entry.Highlights.InRow(RowFilter)
             End If
 
             If Me.ColFilter >= 0 Then
-                display = display And entry.Highlights.InColumn(ColFilter)
+                display = display AndAlso entry.Highlights IsNot Nothing AndAlso entry.Highlights.InColumn(ColFilter)
             End If
 
             If display Then
