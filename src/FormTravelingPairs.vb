@@ -164,7 +164,7 @@ Public Class FormTravelingPairs
                             If strand = -1 Then
                                 strand = sz
                             Else
-                                If sz <> strand Then
+                                If sz <> strand AndAlso sz <> -1 Then
                                     strand = -2
                                 End If
                             End If
