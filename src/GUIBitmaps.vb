@@ -75,8 +75,12 @@ Public Class GUIBitmaps
             ' or CellHeight of zero or less makes the Bitmap constructor throw ArgumentException.
             Dim n As Integer = gd.Sizer.CellWidth
             Dim m As Integer = gd.Sizer.CellHeight
+            Dim oldFocus As Bitmap = Focus(b)
+            Dim oldGroup As Bitmap = Group(b)
             Focus(b) = New Bitmap(n, m, Drawing.Imaging.PixelFormat.Format32bppArgb)
             Group(b) = New Bitmap(n, m, Drawing.Imaging.PixelFormat.Format32bppArgb)
+            If oldFocus IsNot Nothing Then oldFocus.Dispose()
+            If oldGroup IsNot Nothing Then oldGroup.Dispose()
             For x As Integer = 0 To n - 1
                 ' This is true for the two leftmost and the two rightmost columns. It is worked
                 ' out once per column because it does not depend on y. For CellWidth 30, n - 3 is
@@ -852,7 +856,9 @@ Public Class GUIBitmaps
                 palet(9) = clrs(t)
                 ' A new bitmap is made for each colour and digit, MarkSize square and in 32-bit
                 ' ARGB so the graded alphas survive.
+                Dim oldPM As Bitmap = BmpPM(t, d)
                 BmpPM(t, d) = New Bitmap(gd.Sizer.MarkSize, gd.Sizer.MarkSize, Drawing.Imaging.PixelFormat.Format32bppArgb)
+                If oldPM IsNot Nothing Then oldPM.Dispose()
                 ' Every pixel comes from shape, so shape must be at least MarkSize on each side.
                 For py As Integer = 0 To gd.Sizer.MarkSize - 1
                     For px As Integer = 0 To gd.Sizer.MarkSize - 1
