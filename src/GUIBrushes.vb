@@ -34,6 +34,7 @@ Public Class GUIBrushes
     ''' a SolidBrush keeps the colour it was created with.
     ''' </summary>
     Public Sub Refresh(ByVal gc As GUIColors)
+        DisposeBrushes()
         HatchedRC = New SolidBrush(gc.HatchedRC)
         BackHatched = New SolidBrush(gc.BackHatched)
         BackPeer = New SolidBrush(gc.CellPeer)
@@ -76,5 +77,18 @@ Public Class GUIBrushes
         Colors(15) = New SolidBrush(gc.Exclude)
         Colors(16) = New SolidBrush(gc.Conflict)
         Colors(17) = New SolidBrush(gc.Confirm)
+    End Sub
+    Private Sub DisposeBrushes()
+        For Each b As Brush In New Brush() {HatchedRC, BackHatched, BackUser, BackGiven, BackSolved, BackWatch, BackPeer,
+                                            SymbolGiven, SymbolPen1, SymbolPen2, SymbolPencil, SymbolError, SymbolOther,
+                                            SymbolDimmed, GridBorder, NonetBorder, ExtraBorder}
+            If b IsNot Nothing Then b.Dispose()
+        Next
+        For Each b As Brush In HintUnit
+            If b IsNot Nothing Then b.Dispose()
+        Next
+        For Each b As Brush In Colors
+            If b IsNot Nothing Then b.Dispose()
+        Next
     End Sub
 End Class
