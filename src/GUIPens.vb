@@ -19,6 +19,13 @@ Public Class GUIPens
     ''' each Pen keeps the colour it was built with.
     ''' </summary>
     Public Sub Refresh(ByVal gc As GUIColors)
+        For Each p As Pen In New Pen() {CellBorder, CellBorderDark, Arrows, ExtraBorder, Diagonal}
+            If p IsNot Nothing Then p.Dispose()
+        Next
+        For i As Integer = 1 To 14
+            If ColorPenH(i) IsNot Nothing Then ColorPenH(i).Dispose()
+            If ColorPenL(i) IsNot Nothing Then ColorPenL(i).Dispose()
+        Next
         CellBorder = New Pen(gc.CellBorder)
         CellBorderDark = New Pen(gc.CellBorderDark)
         Arrows = New Pen(gc.SymbolPencil)
