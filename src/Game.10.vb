@@ -531,7 +531,15 @@ Public Class ItemBox
   Public Function MovedScroll(ByVal yd As Integer) As Boolean
     ' yd is the pixel offset since StartScroll. The \ operator truncates toward zero, so with 2
     ' pixels per position, yd 7 moves 3 and yd -7 moves -3.
-    Dim PsNew As Integer = ScrollStartPos + yd \ VerticalUnitsPerPos
+    Dim PsNew As Integer
+    If VerticalUnitsPerPos > 0 Then
+      PsNew = ScrollStartPos + yd \ VerticalUnitsPerPos
+    Else
+      ' Less than one pixel per position: map the offset across the whole track instead.
+      Dim Track As Integer = ScrollBackRect.Height - ScrollButtonRect.Height
+      If Track <= 0 Then Return False
+      PsNew = ScrollStartPos + CInt(CLng(yd) * MaxPos \ Track)
+    End If
     If PsNew <> Pos Then
       Dim PsOld As Integer = Pos
       SetPos(PsNew)

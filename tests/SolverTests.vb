@@ -166,6 +166,19 @@ Public Class SolverTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ThumbDragsThroughALongLog()
+        ' 200 rounds on an 81-pixel track leave less than one pixel a position.
+        Dim box As New ItemBox With {.Left = 0, .Top = 0, .Width = 100, .Height = 112, .Rows = 8}
+        box.SetScrollMeasurements()
+        box.SetCount(200)
+        box.StartScroll()
+        Assert.True(box.MovedScroll(500))
+        Assert.Equal(box.MaxPos, box.Pos)
+        Assert.True(box.MovedScroll(0))
+        Assert.Equal(0, box.Pos)
+    End Sub
+
 #End Region
 
 #Region "Techniques"
