@@ -147,6 +147,15 @@ Partial Public Class Game
 
         Dim dark As Color
 
+        ReleaseBrush(BrushFB)
+        ReleaseBrush(BrushSB)
+        ReleaseBrush(BrushSelFore)
+        ReleaseBrush(BrushSelBack)
+        ReleaseBrush(BrushDim)
+        ReleaseBrush(BrushRCN)
+        ReleasePen(PenFBH)
+        ReleasePen(PenFBL)
+
         ' Standard uses the shared system brushes and pens, which must not be disposed. Every
         ' other style creates new instances on each call.
         Select Case Grid.Options.Style
@@ -291,6 +300,20 @@ Partial Public Class Game
             p.ApplyStyle(PenFBH, PenFBL)
         Next
 
+    End Sub
+
+    Private Shared Sub ReleaseBrush(ByVal b As Brush)
+        If b Is Nothing Then Exit Sub
+        Dim sb As SolidBrush = TryCast(b, SolidBrush)
+        If sb IsNot Nothing AndAlso sb.Color.IsSystemColor AndAlso sb Is SystemBrushes.FromSystemColor(sb.Color) Then Exit Sub
+        b.Dispose()
+    End Sub
+
+    Private Shared Sub ReleasePen(ByVal p As Pen)
+        If p Is Nothing Then Exit Sub
+        ' Only the Standard style sets system-colour pens, and those are the shared SystemPens.
+        If p.Color.IsSystemColor Then Exit Sub
+        p.Dispose()
     End Sub
 
     ''' <summary>
