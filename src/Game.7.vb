@@ -251,6 +251,8 @@ Partial Public Class Game
             Next
         Next
 
+        Image.Dispose()
+
         Clipboard.SetDataObject(ImageNew)
 
         MsgBox("Grid image copied to the clipboard", MsgBoxStyle.Information, "SudoCue")
