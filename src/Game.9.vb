@@ -199,6 +199,7 @@ Partial Class Game
         If MustWait("Show Options") Then Return
         Dim fo As New EditOptions(Grid)
         fo.ShowDialog(Me)
+        fo.Dispose()
         EndWait()
         ' The whole form is repainted, because the options may change how everything is drawn.
         Refresh()
@@ -608,8 +609,10 @@ Partial Class Game
 
         y0 = 80
         e.Graphics.DrawString("SudoCue " & Grid.Variation.ToString(), cfont, Brushes.Black, 20, y0)
+        cfont.Dispose()
         cfont = New Font("Arial", 11.0F, FontStyle.Regular)
         e.Graphics.DrawString(cs, cfont, Brushes.Black, 200, y0 + 1)
+        cfont.Dispose()
 
         Dim cHeight As Integer, cWidth As Integer, alHor As Integer
         Dim gv As Integer, pv As Integer
@@ -729,6 +732,8 @@ Partial Class Game
         Next
 
         cPen.Dispose()
+        cfont.Dispose()
+        nFont.Dispose()
         ' Everything fits on one page.
         e.HasMorePages = False
     End Sub
@@ -846,12 +851,15 @@ Partial Class Game
         Dim bPen As New System.Drawing.Pen(Color.FromArgb(80, 44, 36, 28))
         g.DrawLine(bPen, PopupMenu.Left + 1, PopupMenu.Top + PopupMenu.Height, PopupMenu.Left + PopupMenu.Width - 1, PopupMenu.Top + PopupMenu.Height)
         g.DrawLine(bPen, PopupMenu.Left + PopupMenu.Width, PopupMenu.Top + 1, PopupMenu.Left + PopupMenu.Width, PopupMenu.Top + PopupMenu.Height + 0)
+        bPen.Dispose()
         bPen = New System.Drawing.Pen(Color.FromArgb(50, 44, 36, 28))
         g.DrawLine(bPen, PopupMenu.Left + 2, PopupMenu.Top + PopupMenu.Height + 1, PopupMenu.Left + PopupMenu.Width + 0, PopupMenu.Top + PopupMenu.Height + 1)
         g.DrawLine(bPen, PopupMenu.Left + PopupMenu.Width + 1, PopupMenu.Top + 2, PopupMenu.Left + PopupMenu.Width + 1, PopupMenu.Top + PopupMenu.Height + 1)
+        bPen.Dispose()
         bPen = New System.Drawing.Pen(Color.FromArgb(15, 44, 36, 28))
         g.DrawLine(bPen, PopupMenu.Left + 3, PopupMenu.Top + PopupMenu.Height + 2, PopupMenu.Left + PopupMenu.Width + 1, PopupMenu.Top + PopupMenu.Height + 2)
         g.DrawLine(bPen, PopupMenu.Left + PopupMenu.Width + 2, PopupMenu.Top + 3, PopupMenu.Left + PopupMenu.Width + 2, PopupMenu.Top + PopupMenu.Height + 2)
+        bPen.Dispose()
         g.Dispose()
         ' Popup mouse tracking is reset each time the menu opens.
         PopupX = 0
