@@ -66,71 +66,71 @@ Partial Public Class Game
 
             Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
             Dim line As String = ""
-            Dim response As System.Net.WebResponse = request.GetResponse()
-            Dim reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
-            Dim text As String = reader.ReadToEnd()
-            ' ChrW(60) is "<", so each tag starts a new piece. The StartsWith("input") test then
-            ' sees the input tags.
-            Dim tmp() As String = text.Split(New Char() {ChrW(60), vbCr, vbLf}) 'Read Puzzle 
+            Using response As System.Net.WebResponse = request.GetResponse()
+                Dim reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
+                Dim text As String = reader.ReadToEnd()
+                ' ChrW(60) is "<", so each tag starts a new piece. The StartsWith("input") test then
+                ' sees the input tags.
+                Dim tmp() As String = text.Split(New Char() {ChrW(60), vbCr, vbLf}) 'Read Puzzle 
 
-            For Each itm As String In tmp
-                If itm.StartsWith("input") Then 'Data starts with <input..
-                    ' The 7 skips the text `value="`, and one character is taken. An empty value
-                    ' yields the closing quote, which is not numeric and is stored as 0.
-                    itm = itm.Substring(itm.IndexOf("value=""") + 7, 1)
-                    If IsNumeric(itm) Then
-                        line += itm 'Collect givens 
-                    Else
-                        line += "0"
+                For Each itm As String In tmp
+                    If itm.StartsWith("input") Then 'Data starts with <input..
+                        ' The 7 skips the text `value="`, and one character is taken. An empty value
+                        ' yields the closing quote, which is not numeric and is stored as 0.
+                        itm = itm.Substring(itm.IndexOf("value=""") + 7, 1)
+                        If IsNumeric(itm) Then
+                            line += itm 'Collect givens 
+                        Else
+                            line += "0"
+                        End If
+                    End If
+                Next
+
+                ' Only exactly 81 cells are accepted. Any other count leaves the grid untouched, with
+                ' no message.
+                If line.Length = 81 Then
+                    ' The 81 digits arrive as nine runs of nine, one run per 3x3 box and each box read
+                    ' row by row. This rebuilds them in row order. Output row 0 is the first three
+                    ' digits of boxes 0, 1 and 2, taken from offsets 0, 9 and 18. Row 1 is their
+                    ' second three, from offsets 3, 12 and 21. Output position 3 therefore takes input
+                    ' position 9.
+                    line = line.Substring(0, 3) _
+                    & line.Substring(9, 3) _
+                    & line.Substring(18, 3) _
+                    & line.Substring(3, 3) _
+                    & line.Substring(12, 3) _
+                    & line.Substring(21, 3) _
+                    & line.Substring(6, 3) _
+                    & line.Substring(15, 3) _
+                    & line.Substring(24, 3) _
+                    & line.Substring(27, 3) _
+                    & line.Substring(36, 3) _
+                    & line.Substring(45, 3) _
+                    & line.Substring(30, 3) _
+                    & line.Substring(39, 3) _
+                    & line.Substring(48, 3) _
+                    & line.Substring(33, 3) _
+                    & line.Substring(42, 3) _
+                    & line.Substring(51, 3) _
+                    & line.Substring(54, 3) _
+                    & line.Substring(63, 3) _
+                    & line.Substring(72, 3) _
+                    & line.Substring(57, 3) _
+                    & line.Substring(66, 3) _
+                    & line.Substring(75, 3) _
+                    & line.Substring(60, 3) _
+                    & line.Substring(69, 3) _
+                    & line.Substring(78, 3)
+
+                    Dim puzzle As New Puzzle(line)
+                    If puzzle.Format <> PuzzleFormat.Invalid Then
+                        Grid.PasteFromString(puzzle, "One-Trick Pony " & ThisDate())
+                        SetMenuForMode()
                     End If
                 End If
-            Next
 
-            ' Only exactly 81 cells are accepted. Any other count leaves the grid untouched, with
-            ' no message.
-            If line.Length = 81 Then
-                ' The 81 digits arrive as nine runs of nine, one run per 3x3 box and each box read
-                ' row by row. This rebuilds them in row order. Output row 0 is the first three
-                ' digits of boxes 0, 1 and 2, taken from offsets 0, 9 and 18. Row 1 is their
-                ' second three, from offsets 3, 12 and 21. Output position 3 therefore takes input
-                ' position 9.
-                line = line.Substring(0, 3) _
-                & line.Substring(9, 3) _
-                & line.Substring(18, 3) _
-                & line.Substring(3, 3) _
-                & line.Substring(12, 3) _
-                & line.Substring(21, 3) _
-                & line.Substring(6, 3) _
-                & line.Substring(15, 3) _
-                & line.Substring(24, 3) _
-                & line.Substring(27, 3) _
-                & line.Substring(36, 3) _
-                & line.Substring(45, 3) _
-                & line.Substring(30, 3) _
-                & line.Substring(39, 3) _
-                & line.Substring(48, 3) _
-                & line.Substring(33, 3) _
-                & line.Substring(42, 3) _
-                & line.Substring(51, 3) _
-                & line.Substring(54, 3) _
-                & line.Substring(63, 3) _
-                & line.Substring(72, 3) _
-                & line.Substring(57, 3) _
-                & line.Substring(66, 3) _
-                & line.Substring(75, 3) _
-                & line.Substring(60, 3) _
-                & line.Substring(69, 3) _
-                & line.Substring(78, 3)
-
-                Dim puzzle As New Puzzle(line)
-                If puzzle.Format <> PuzzleFormat.Invalid Then
-                    Grid.PasteFromString(puzzle, "One-Trick Pony " & ThisDate())
-                    SetMenuForMode()
-                End If
-            End If
-
-            reader.Close()
-            response.Close()
+                reader.Close()
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Open Pony")
@@ -158,34 +158,34 @@ Partial Public Class Game
             Dim url = "http://www.dailygrid.example/getdailyrated.php?do=667&rate=" & lvl.ToString
 
             Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
-            Dim response As System.Net.WebResponse = request.GetResponse()
-            Dim reader As System.IO.StreamReader = New System.IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
-            Dim line As String
+            Using response As System.Net.WebResponse = request.GetResponse()
+                Dim reader As System.IO.StreamReader = New System.IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
+                Dim line As String
 
-            Dim title As String = "Lite " & ThisDate() & " "
-            ' Levels outside 0 to 3 still download, but the title then ends in a bare space.
-            Select Case lvl
-                Case 0
-                    title += "Mild"
-                Case 1
-                    title += "Modest"
-                Case 2
-                    title += "Mean"
-                Case 3
-                    title += "Maniac"
-            End Select
+                Dim title As String = "Lite " & ThisDate() & " "
+                ' Levels outside 0 to 3 still download, but the title then ends in a bare space.
+                Select Case lvl
+                    Case 0
+                        title += "Mild"
+                    Case 1
+                        title += "Modest"
+                    Case 2
+                        title += "Mean"
+                    Case 3
+                        title += "Maniac"
+                End Select
 
-            line = reader.ReadLine()
-            If Not line Is Nothing Then
-                Dim puzzle As New Puzzle(line)
-                If puzzle.Format <> PuzzleFormat.Invalid Then
-                    Grid.PasteFromString(puzzle, title)
-                    SetMenuForMode()
+                line = reader.ReadLine()
+                If Not line Is Nothing Then
+                    Dim puzzle As New Puzzle(line)
+                    If puzzle.Format <> PuzzleFormat.Invalid Then
+                        Grid.PasteFromString(puzzle, title)
+                        SetMenuForMode()
+                    End If
                 End If
-            End If
 
-            reader.Close()
-            response.Close()
+                reader.Close()
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Open Lite")
@@ -213,46 +213,46 @@ Partial Public Class Game
             ' after the level prefix such as "2H".
             Dim url As String = "http://www.sudoku.com.au/" & lvl & Today.Day & "-" & Today.Month & "-" & Today.Year & "-sudoku.aspx"
             Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
-            Dim response As System.Net.WebResponse = request.GetResponse()
-            Dim reader As System.IO.StreamReader = New System.IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
-            Dim text As String
-            Dim title As String = "AU " & ThisDate() & " "
-            Select Case lvl
-                Case "5E"
-                    title += "Easy"
-                Case "3M"
-                    title += "Medium"
-                Case "2H"
-                    title += "Hard"
-                Case "1V"
-                    title += "Tough"
-            End Select
+            Using response As System.Net.WebResponse = request.GetResponse()
+                Dim reader As System.IO.StreamReader = New System.IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
+                Dim text As String
+                Dim title As String = "AU " & ThisDate() & " "
+                Select Case lvl
+                    Case "5E"
+                        title += "Easy"
+                    Case "3M"
+                        title += "Medium"
+                    Case "2H"
+                        title += "Hard"
+                    Case "1V"
+                        title += "Tough"
+                End Select
 
-            text = reader.ReadLine()
-            Dim line As String = Nothing
-            While Not text Is Nothing
-                ' The line is trimmed because the declaration can be indented in the page.
-                If text.Trim.StartsWith("var iGridUnsolved=") Then
-                    ' This assumes one character per cell, separated by commas. Removing the
-                    ' commas leaves the digits packed together. If fewer than 81 remain, Substring
-                    ' throws and the message box reports it.
-                    line = text.Substring(text.IndexOf("(") + 1).Replace(",", "").Substring(0, 81)
-                    ' Clearing text ends the loop after the first match. Later lines are not read.
-                    text = Nothing
-                Else
-                    text = reader.ReadLine()
+                text = reader.ReadLine()
+                Dim line As String = Nothing
+                While Not text Is Nothing
+                    ' The line is trimmed because the declaration can be indented in the page.
+                    If text.Trim.StartsWith("var iGridUnsolved=") Then
+                        ' This assumes one character per cell, separated by commas. Removing the
+                        ' commas leaves the digits packed together. If fewer than 81 remain, Substring
+                        ' throws and the message box reports it.
+                        line = text.Substring(text.IndexOf("(") + 1).Replace(",", "").Substring(0, 81)
+                        ' Clearing text ends the loop after the first match. Later lines are not read.
+                        text = Nothing
+                    Else
+                        text = reader.ReadLine()
+                    End If
+                End While
+                If Not line Is Nothing Then
+                    Dim puzzle As New Puzzle(line)
+                    If puzzle.Format <> PuzzleFormat.Invalid Then
+                        Grid.PasteFromString(puzzle, title)
+                        SetMenuForMode()
+                    End If
                 End If
-            End While
-            If Not line Is Nothing Then
-                Dim puzzle As New Puzzle(line)
-                If puzzle.Format <> PuzzleFormat.Invalid Then
-                    Grid.PasteFromString(puzzle, title)
-                    SetMenuForMode()
-                End If
-            End If
 
-            reader.Close()
-            response.Close()
+                reader.Close()
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Open AU")
@@ -282,62 +282,62 @@ Partial Public Class Game
             If weekly Then url = "http://www.sudoku.org.uk/WeeklySudoku.asp"
 
             Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
-            Dim response As System.Net.WebResponse = request.GetResponse()
-            Dim reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
-            Dim title As String = ""
-            Dim text As String
-            line = ""
-            text = reader.ReadLine
-            While Not text Is Nothing
-                If text.StartsWith("<span class=""newtitle"">") Then
-                    title = "MM " & text.Replace("<span class=""newtitle"">#", "").Replace(":</span><br>", "")
-                    If weekly Then
-                        If title.IndexOf(" to ") > 0 Then
-                            ' The weekly title keeps the text up to and including the space before
-                            ' " to ". "Extreme" is appended straight after that space.
-                            title = title.Substring(0, title.IndexOf(" to ") + 1)
+            Using response As System.Net.WebResponse = request.GetResponse()
+                Dim reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
+                Dim title As String = ""
+                Dim text As String
+                line = ""
+                text = reader.ReadLine
+                While Not text Is Nothing
+                    If text.StartsWith("<span class=""newtitle"">") Then
+                        title = "MM " & text.Replace("<span class=""newtitle"">#", "").Replace(":</span><br>", "")
+                        If weekly Then
+                            If title.IndexOf(" to ") > 0 Then
+                                ' The weekly title keeps the text up to and including the space before
+                                ' " to ". "Extreme" is appended straight after that space.
+                                title = title.Substring(0, title.IndexOf(" to ") + 1)
+                            End If
                         End If
                     End If
-                End If
-                If text.StartsWith("<span class=""newtitleG"">") Then
-                    If weekly Then
-                        title += "Extreme"
-                    Else
-                        text = text.Substring(text.IndexOf(" - ") + 3)
-                        ' The search for the closing space starts at index 4, so a space in the
-                        ' first four characters is not taken as the end of the level name.
-                        title += "(" & text.Substring(0, text.IndexOf(" ", 4)) & ")"
+                    If text.StartsWith("<span class=""newtitleG"">") Then
+                        If weekly Then
+                            title += "Extreme"
+                        Else
+                            text = text.Substring(text.IndexOf(" - ") + 3)
+                            ' The search for the closing space starts at index 4, so a space in the
+                            ' first four characters is not taken as the end of the level name.
+                            title += "(" & text.Substring(0, text.IndexOf(" ", 4)) & ")"
+                        End If
                     End If
-                End If
-                If text.StartsWith("<td class=""InnerTDone""") Then
-                    ' The cell value is the single character just before "</td>". A blank cell
-                    ' yields a non-digit and is stored as 0.
-                    text = text.Substring(text.IndexOf("</td>") - 1, 1)
-                    If IsNumeric(text) Then
-                        line += text
-                    Else
-                        line += "0"
+                    If text.StartsWith("<td class=""InnerTDone""") Then
+                        ' The cell value is the single character just before "</td>". A blank cell
+                        ' yields a non-digit and is stored as 0.
+                        text = text.Substring(text.IndexOf("</td>") - 1, 1)
+                        If IsNumeric(text) Then
+                            line += text
+                        Else
+                            line += "0"
+                        End If
                     End If
-                End If
-                ' Reading stops as soon as 81 cells are collected, so anything later on the page
-                ' is ignored.
-                If line.Length = 81 Then
-                    text = Nothing
-                Else
-                    text = reader.ReadLine
-                End If
-            End While
+                    ' Reading stops as soon as 81 cells are collected, so anything later on the page
+                    ' is ignored.
+                    If line.Length = 81 Then
+                        text = Nothing
+                    Else
+                        text = reader.ReadLine
+                    End If
+                End While
 
-            ' There is no length check here. If the page ends early, the shorter string still goes
-            ' to Puzzle and is pasted only if its Format is not Invalid.
-            Dim puzzle As New Puzzle(line)
-            If puzzle.Format <> PuzzleFormat.Invalid Then
-                Grid.PasteFromString(puzzle, title)
-                SetMenuForMode()
-            End If
+                ' There is no length check here. If the page ends early, the shorter string still goes
+                ' to Puzzle and is pasted only if its Format is not Invalid.
+                Dim puzzle As New Puzzle(line)
+                If puzzle.Format <> PuzzleFormat.Invalid Then
+                    Grid.PasteFromString(puzzle, title)
+                    SetMenuForMode()
+                End If
 
-            reader.Close()
-            response.Close()
+                reader.Close()
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Open Internet Sudoku")
@@ -365,55 +365,55 @@ Partial Public Class Game
 
             Dim url As String = "http://www.playr.co.uk/sudoku/index.php?noflash=1&class=" + lvl.ToString
             Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
-            Dim response As System.Net.WebResponse = request.GetResponse()
-            Dim reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
+            Using response As System.Net.WebResponse = request.GetResponse()
+                Dim reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
 
-            Dim title As String = "Playr " & ThisDate() & " "
-            Select Case lvl
-                Case 1
-                    title += "Easy"
-                Case 2
-                    title += "Medium"
-                Case 3
-                    title += "Hard"
-                Case 4
-                    title += "Very Hard"
-                Case 5
-                    title += "Fiendish"
-                Case 6
-                    title += "Extreme"
-            End Select
+                Dim title As String = "Playr " & ThisDate() & " "
+                Select Case lvl
+                    Case 1
+                        title += "Easy"
+                    Case 2
+                        title += "Medium"
+                    Case 3
+                        title += "Hard"
+                    Case 4
+                        title += "Very Hard"
+                    Case 5
+                        title += "Fiendish"
+                    Case 6
+                        title += "Extreme"
+                End Select
 
-            line = ""
-            Dim text As String = reader.ReadLine
-            While Not text Is Nothing
-                ' A cell counts only when the line contains "<input" and also "cell" after its
-                ' first character.
-                If text.IndexOf("<input") >= 0 Then
-                    If text.IndexOf("cell") > 0 Then
-                        text = text.Substring(text.IndexOf("value=""") + 7, 1)
-                        If IsNumeric(text) Then
-                            line += text
-                        Else
-                            line += "0"
+                line = ""
+                Dim text As String = reader.ReadLine
+                While Not text Is Nothing
+                    ' A cell counts only when the line contains "<input" and also "cell" after its
+                    ' first character.
+                    If text.IndexOf("<input") >= 0 Then
+                        If text.IndexOf("cell") > 0 Then
+                            text = text.Substring(text.IndexOf("value=""") + 7, 1)
+                            If IsNumeric(text) Then
+                                line += text
+                            Else
+                                line += "0"
+                            End If
                         End If
                     End If
-                End If
-                If line.Length = 81 Then
-                    text = Nothing
-                Else
-                    text = reader.ReadLine
-                End If
-            End While
+                    If line.Length = 81 Then
+                        text = Nothing
+                    Else
+                        text = reader.ReadLine
+                    End If
+                End While
 
-            Dim puzzle As New Puzzle(line)
-            If puzzle.Format <> PuzzleFormat.Invalid Then
-                Grid.PasteFromString(puzzle, title)
-                SetMenuForMode()
-            End If
+                Dim puzzle As New Puzzle(line)
+                If puzzle.Format <> PuzzleFormat.Invalid Then
+                    Grid.PasteFromString(puzzle, title)
+                    SetMenuForMode()
+                End If
 
-            reader.Close()
-            response.Close()
+                reader.Close()
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Open Internet Sudoku")
@@ -443,50 +443,50 @@ Partial Public Class Game
             ' gives "0305" after the year.
             Dim url As String = "http://www.brainbashers.com/showsudoku.asp?diff=" + lvl.ToString & "&date=" & Date.Today.Year.ToString & Date.Today.Month.ToString("00") & Date.Today.Day.ToString("00")
             Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(url)
-            Dim response As System.Net.WebResponse = request.GetResponse()
-            Dim reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
+            Using response As System.Net.WebResponse = request.GetResponse()
+                Dim reader As IO.StreamReader = New IO.StreamReader(response.GetResponseStream(), System.Text.Encoding.GetEncoding("utf-8"))
 
-            Dim title As String = "BB " & ThisDate() & " "
-            Select Case lvl
-                Case 1
-                    title += "Very Easy"
-                Case 2
-                    title += "Easy"
-                Case 3
-                    title += "Medium"
-                Case 4
-                    title += "Hard"
-                Case 5
-                    title += "Very Hard"
-                Case 6
-                    title += "Super Hard"
-            End Select
+                Dim title As String = "BB " & ThisDate() & " "
+                Select Case lvl
+                    Case 1
+                        title += "Very Easy"
+                    Case 2
+                        title += "Easy"
+                    Case 3
+                        title += "Medium"
+                    Case 4
+                        title += "Hard"
+                    Case 5
+                        title += "Very Hard"
+                    Case 6
+                        title += "Super Hard"
+                End Select
 
-            line = ""
-            Dim text As String = reader.ReadLine
-            While Not text Is Nothing
-                If text.StartsWith("<input type=""hidden"" id=""cq""") Then
-                    ' This takes the 81 characters after `value="` in the hidden field. If fewer
-                    ' follow, Substring throws and the message box reports it.
-                    line = text.Substring(text.IndexOf("value=""") + 7, 81)
+                line = ""
+                Dim text As String = reader.ReadLine
+                While Not text Is Nothing
+                    If text.StartsWith("<input type=""hidden"" id=""cq""") Then
+                        ' This takes the 81 characters after `value="` in the hidden field. If fewer
+                        ' follow, Substring throws and the message box reports it.
+                        line = text.Substring(text.IndexOf("value=""") + 7, 81)
+                    End If
+                    ' Once 81 characters are read, the loop stops, so later lines of the page are
+                    ' never examined.
+                    If line.Length = 81 Then
+                        text = Nothing
+                    Else
+                        text = reader.ReadLine
+                    End If
+                End While
+
+                Dim puzzle As New Puzzle(line)
+                If puzzle.Format <> PuzzleFormat.Invalid Then
+                    Grid.PasteFromString(puzzle, title)
+                    SetMenuForMode()
                 End If
-                ' Once 81 characters are read, the loop stops, so later lines of the page are
-                ' never examined.
-                If line.Length = 81 Then
-                    text = Nothing
-                Else
-                    text = reader.ReadLine
-                End If
-            End While
 
-            Dim puzzle As New Puzzle(line)
-            If puzzle.Format <> PuzzleFormat.Invalid Then
-                Grid.PasteFromString(puzzle, title)
-                SetMenuForMode()
-            End If
-
-            reader.Close()
-            response.Close()
+                reader.Close()
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Open Internet Sudoku")

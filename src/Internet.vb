@@ -10,12 +10,13 @@ Public Class Internet
     Public Shared Function GetWebPage(ByVal url As String) As WebPage
         Dim wp As New WebPage
         Try
-            Dim response As WebResponse = WebRequest.Create(url).GetResponse
-            Dim reader As New IO.StreamReader(response.GetResponseStream, System.Text.Encoding.GetEncoding("utf-8"))
-            Do Until reader.EndOfStream
-                wp.Add(reader.ReadLine)
-            Loop
-            reader.Close() : response.Close()
+            Using response As WebResponse = WebRequest.Create(url).GetResponse
+                Using reader As New IO.StreamReader(response.GetResponseStream, System.Text.Encoding.GetEncoding("utf-8"))
+                    Do Until reader.EndOfStream
+                        wp.Add(reader.ReadLine)
+                    Loop
+                End Using
+            End Using
             wp.ReadOK = True
         Catch ex As Exception
             MessageBox.Show("Error reading web page:" & Environment.NewLine & Environment.NewLine & ex.Message, _
