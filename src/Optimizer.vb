@@ -92,7 +92,7 @@ Public Class Optimizer
 				advanced = True
 				' ValidGivens is a snapshot of the last accepted pattern. The return value
 				' tells whether any set was removed.
-				ValidGivenCount = 0
+				ValidGivenCount = GivenCount
 				For idx = 0 To 80
 					ValidGivens(idx) = Givens(idx)
 				Next
