@@ -434,11 +434,14 @@ Public Class PopupContainer
         Dim darkPen As New Pen(Color.FromArgb(80, &H2C, &H24, &H1C))
         e.Graphics.DrawLine(darkPen, 1, Me.Height - 3, Me.Width - 3, Me.Height - 3)
         e.Graphics.DrawLine(darkPen, Me.Width - 3, 1, Me.Width - 3, Me.Height - 4)
+        darkPen.Dispose()
         darkPen = New Pen(Color.FromArgb(50, &H2C, &H24, &H1C))
         e.Graphics.DrawLine(darkPen, 2, Me.Height - 2, Me.Width - 2, Me.Height - 2)
         e.Graphics.DrawLine(darkPen, Me.Width - 2, 2, Me.Width - 2, Me.Height - 4)
+        darkPen.Dispose()
         darkPen = New Pen(Color.FromArgb(15, &H2C, &H24, &H1C))
         e.Graphics.DrawLine(darkPen, 3, Me.Height - 1, Me.Width - 1, Me.Height - 1)
         e.Graphics.DrawLine(darkPen, Me.Width - 1, 3, Me.Width - 1, Me.Height - 4)
+        darkPen.Dispose()
     End Sub
 End Class
