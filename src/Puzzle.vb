@@ -112,11 +112,10 @@ Public Class Puzzle
 
         For Each c As Char In data
 
-            ' Source keeps every non-control character, comments included. Only the counting below
-            ' skips comments.
-            If Not Char.IsControl(c) Then Source &= c
+            ' Source keeps every non-control character outside comments.
+            If Not Char.IsControl(c) AndAlso Not comment AndAlso c <> "#"c Then Source &= c
 
-            ' A comment runs until a carriage return; a lone line feed does not end it.
+            ' A comment runs until a carriage return or a line feed.
             If c = "#"c Then
 
                 comment = True
@@ -124,7 +123,7 @@ Public Class Puzzle
                 ur = False
                 br = False
 
-            ElseIf c = vbCr Then
+            ElseIf c = vbCr OrElse c = vbLf Then
 
                 comment = False
                 dg = Nothing

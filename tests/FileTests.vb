@@ -63,6 +63,17 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub CommentLineIsSkipped()
+        Dim gd As Grid = NewGrid()
+        Dim fn As String = WriteFile(".ss", New String() {"# Paper 12. Hard"}.Concat(Rows(Second)).ToArray())
+        gd.LoadFile(fn, False)
+        Assert.Equal(Second, Givens(gd))
+        File.WriteAllText(fn, File.ReadAllText(fn).Replace(vbLf, vbCrLf))
+        gd.LoadFile(fn, False)
+        Assert.Equal(Second, Givens(gd))
+    End Sub
+
+    <Fact>
     Public Sub EachFormatSavesAndReloads()
         Dim gd As Grid = PlayGrid(Easy)
         gd.Author = "Bob"
