@@ -85,6 +85,7 @@ Partial Public Class Sizer
     Public Sub SetMeasurements(ByVal gd As Grid)
         ' Only sizes 0 to 4 are handled. Any other value keeps the previous figures; on a first
         ' call that means zero sizes and no DigitFont.
+        Dim oldFont As Font = DigitFont
         Select Case gd.Options.GridSize
             Case 0
                 MarkSize = 8
@@ -122,6 +123,7 @@ Partial Public Class Sizer
                 DigitX = 11
                 DigitY = 9
         End Select
+        If oldFont IsNot Nothing AndAlso oldFont IsNot DigitFont Then oldFont.Dispose()
         ' Three marks plus two offsets and two gaps: size 0 gives 8*3+2+2=28, size 4 gives
         ' 14*3+6+4=52.
         CellWidth = MarkSize * 3 + MarkOffset * 2 + MarkSpace * 2
