@@ -67,7 +67,7 @@ Public Class ForcedSolver
         InitializeSolver()
         RecurseSolver()
 
-        If SolutionCount = MaximumSolutions Then
+        If SolutionCount > MaximumSolutions Then
             For Each c As Cell In Grid.Cells
                 If c.Status <> CellStatus.Given Then
                     c.SolverMixed = True
