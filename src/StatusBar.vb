@@ -211,6 +211,7 @@ Public Class StatusBar
 	Public Sub StartTimer()
 		' Restarting a running timer would reset StartTick and lose the current span.
 		If TimerActive Then Exit Sub
+		TimerPaused = False
 		StartTick = Environment.TickCount
 		Timer.Start()
 		TimerActive = True
@@ -316,7 +317,11 @@ Public Class StatusBar
 	End Sub
 
 	Private Sub FillCountChanged() Handles Grid.FillCountChanged
-		PanelFilled.Text = Grid.FillCount.ToString
+		If Grid.FillCount = 0 Then
+			PanelFilled.Text = ""
+		Else
+			PanelFilled.Text = Grid.FillCount.ToString
+		End If
 	End Sub
 
 	Private Sub SolverFinished() Handles Grid.SolverFinished
