@@ -77,9 +77,9 @@ Public Class StatusPanel
 		e.Graphics.DrawLine(Grid.Pens.ControlLight, 0, Height - 1, Width - 1, Height - 1)
 
 		If TextBoxStyle Then
-			e.Graphics.DrawString(mText, Font, Grid.Brushes.ControlText, 1, 1)
-		Else
 			e.Graphics.DrawString(mText, Font, Grid.Brushes.WindowText, 1, 1)
+		Else
+			e.Graphics.DrawString(mText, Font, Grid.Brushes.ControlText, 1, 1)
 		End If
 	End Sub
 
