@@ -603,13 +603,13 @@ Namespace Tricks
             'Only process the shortest chains for eliminations
             Dim ShortestLink As NodeLink = Nothing
             ' The first link seeds the pick. After that, a link replaces it when it is shorter, or
-            ' otherwise when it has more victims.
+            ' when it is equally short and has more victims.
             For Each NetVictim As NodeLink In NodeLinks
                 If ShortestLink Is Nothing Then
                     ShortestLink = NetVictim
                 ElseIf NetVictim.Distance < ShortestLink.Distance Then
                     ShortestLink = NetVictim
-                ElseIf NetVictim.Victims.Count > ShortestLink.Victims.Count Then
+                ElseIf NetVictim.Distance = ShortestLink.Distance AndAlso NetVictim.Victims.Count > ShortestLink.Victims.Count Then
                     ShortestLink = NetVictim
                 End If
             Next
