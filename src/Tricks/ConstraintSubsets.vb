@@ -371,19 +371,22 @@ Public NotInheritable Class ConstraintSubsets
         ' Removes constraint from list, as candidate is also included in set B.
         Public Sub CoverA()
             IsCoveredA = True
-            ' The node keeps its pointers so UncoverA can relink it in place.
-            NextConstraintA.PrevConstraintA = PrevConstraintA
-            PrevConstraintA.NextConstraintA = NextConstraintA
             ' Uncover member candidates.
             Dim nd As Node = NextMember
             Do Until nd.IsConstraint
                 nd.Owner.IncludeInSetA()
                 nd = nd.NextMember
             Loop
+            ' The node keeps its pointers so UncoverA can relink it in place.
+            NextConstraintA.PrevConstraintA = PrevConstraintA
+            PrevConstraintA.NextConstraintA = NextConstraintA
         End Sub
 
         ' Returns the constraint into list, as candidate is no longer included in set B.
         Public Sub UncoverA()
+            ' This places the column back into the data structure.
+            NextConstraintA.PrevConstraintA = Me
+            PrevConstraintA.NextConstraintA = Me
             ' Cover member candidates.
             Dim nd As Node = PrevMember
             ' Walks the members back to front, the reverse of CoverA, so requests are revoked in
@@ -392,9 +395,6 @@ Public NotInheritable Class ConstraintSubsets
                 nd.Owner.ExcludeFromSetA()
                 nd = nd.PrevMember
             Loop
-            ' This places the column back into the data structure.
-            NextConstraintA.PrevConstraintA = Me
-            PrevConstraintA.NextConstraintA = Me
             IsCoveredA = False
         End Sub
 
