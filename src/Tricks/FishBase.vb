@@ -257,7 +257,7 @@ Namespace Tricks
                     Case 1
                         Return "There is a " & name.ToLower & " in the grid"
                     Case 2
-                        Return "How about fishing for digit " & did()
+                        Return "How about fishing for " & did()
                     Case Else
                         Return "Look at " & pid()
                 End Select
