@@ -221,8 +221,8 @@ Public MustInherit Class Trick
     Protected MustOverride Function Performed() As Boolean
 
     ''' <summary>
-    ''' Environment.TickCount is in milliseconds. zzTicks is overwritten, not added to, so Ticks
-    ''' holds only the latest call's duration.
+    ''' Environment.TickCount is in milliseconds. zzTicks is added to on each call, so Ticks
+    ''' holds the total duration since ResetSolver.
     ''' </summary>
     Public Function Perform() As Boolean
         zzTries += 1
@@ -230,7 +230,7 @@ Public MustInherit Class Trick
         ' Assigning to the function name sets the return value.
         Perform = Performed()
         If Perform Then zzCount += 1
-        zzTicks = System.Environment.TickCount - zzStartTick
+        zzTicks += System.Environment.TickCount - zzStartTick
     End Function
 
     Public Overrides Function ToString() As String
