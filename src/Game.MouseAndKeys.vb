@@ -12,7 +12,7 @@ Partial Public Class Game
 
 #Region "Form Methods"
 
-    Private Sub Form1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+    Private Sub Game_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
 
         If (e.Button = MouseButtons.Left) And (Control.ModifierKeys = Keys.None) Then
 
@@ -104,7 +104,7 @@ Partial Public Class Game
 
     End Sub
 
-    Private Sub Form1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub Game_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
 
         ' The status-bar tooltip is set again only when the pointer has actually moved. Outside
         ' every panel, or outside the status bar, the text is set empty.
@@ -202,7 +202,7 @@ Partial Public Class Game
 
     End Sub
 
-    Private Sub Form1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
+    Private Sub Game_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
 
         Try
 

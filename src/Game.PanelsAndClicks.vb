@@ -574,7 +574,7 @@ Partial Public Class Game
         If FormBorderStyle = Windows.Forms.FormBorderStyle.None Then CompactMenu.Show(Me, MouseDownX, MouseDownY)
     End Sub
 
-    Private Sub Form1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+    Private Sub Game_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         Try
             ' Every click handler reads these fields rather than the event arguments, so they must
             ' be set before any dispatch.

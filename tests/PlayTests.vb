@@ -219,7 +219,7 @@ Public Class PlayTests
         Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Dim rb As Rectangle = gd.Cells(0).Painter.RectBack
-            Invoke(frm, "Form1_MouseDown", frm, New MouseEventArgs(MouseButtons.None, 1, rb.X + 2, rb.Y + 2, 0))
+            Invoke(frm, "Game_MouseDown", frm, New MouseEventArgs(MouseButtons.None, 1, rb.X + 2, rb.Y + 2, 0))
             Invoke(frm, "MouseRightControlClick")
             Assert.Equal(ToolType.Hatch, gd.Tools.Current)
             ' The grid is painted at once, not left for a later repaint.
