@@ -196,16 +196,16 @@ Partial Public Class Game
   Private Sub MenuSCDN_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McNightmareC.Click, McNightmareA.Click
     OpenNightmare()
   End Sub
-  Private Sub MenuItem18_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteMildC.Click, McLiteMildA.Click
+  Private Sub MenuLiteMild_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteMildC.Click, McLiteMildA.Click
     OpenLite(0)
   End Sub
-  Private Sub MenuItem19_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteModestC.Click, McLiteModestA.Click
+  Private Sub MenuLiteModest_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteModestC.Click, McLiteModestA.Click
     OpenLite(1)
   End Sub
-  Private Sub MenuItem20_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteMeanC.Click, McLiteMeanA.Click
+  Private Sub MenuLiteMean_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteMeanC.Click, McLiteMeanA.Click
     OpenLite(2)
   End Sub
-  Private Sub MenuItem21_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteManiacC.Click, McLiteManiacA.Click
+  Private Sub MenuLiteManiac_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteManiacC.Click, McLiteManiacA.Click
     OpenLite(3)
   End Sub
   Private Sub MenuGaby1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McGabyEasyC.Click, McGabyEasyA.Click
