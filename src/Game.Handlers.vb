@@ -212,7 +212,7 @@ Partial Class Game
         DoRedraw(True)
     End Sub
 
-    Private Sub McCanononicalGrid_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McCanonicalGridA.Click, McCanonicalGridC.Click
+    Private Sub McCanonicalGrid_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McCanonicalGridA.Click, McCanonicalGridC.Click
         If MustWait("Canonicalize") Then Return
         Grid.Canonicalize()
         EndWait()

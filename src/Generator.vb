@@ -778,16 +778,16 @@ Public Class Generator
             NextConstraint.PrevConstraint = PrevConstraint
 
             ' For each row with a 1 in this column
-            ' (each constaint points to first member, which points to subsequent rows)
+            ' (each constraint points to first member, which points to subsequent rows)
             Dim requiringChoice As Dancer = NextMember
             Do While Not requiringChoice.IsConstraint
 
                 ' Find all other entries in that row
-                Dim otherConstain As Dancer = requiringChoice.NextPeer
-                Do While otherConstain IsNot requiringChoice
+                Dim otherConstraint As Dancer = requiringChoice.NextPeer
+                Do While otherConstraint IsNot requiringChoice
                     ' Delete row entries from other columns
-                    otherConstain.Unlink()
-                    otherConstain = otherConstain.NextPeer
+                    otherConstraint.Unlink()
+                    otherConstraint = otherConstraint.NextPeer
                 Loop
                 requiringChoice = requiringChoice.NextMember
             Loop

@@ -7,8 +7,8 @@ Public Class Segment
     Public House1 As House  ' Base house that contains the segment
     Public House2 As House  ' Other house that contains the segment
     Public IntersectionMask As BitMask
-    Public Susplus1Mask As BitMask
-    Public Susplus2Mask As BitMask
+    Public Surplus1Mask As BitMask
+    Public Surplus2Mask As BitMask
 
     Public Count As Integer
     Public IsVariant As Boolean
@@ -20,8 +20,8 @@ Public Class Segment
         House1 = hs1 : House2 = hs2
         IntersectionMask = bm
         ' Cells of House1 outside the intersection. The next line does the same for House2.
-        Susplus1Mask = hs1.CellMask.And(bm.GetComplement)
-        Susplus2Mask = hs2.CellMask.And(bm.GetComplement)
+        Surplus1Mask = hs1.CellMask.And(bm.GetComplement)
+        Surplus2Mask = hs2.CellMask.And(bm.GetComplement)
         Count = 0
         ' Variant if either house's division is variant, whereas Enforce needs both divisions
         ' enforced.
@@ -73,8 +73,8 @@ Public Class Segment
     ''' </summary>
     Public Function LockedInHouse1(ByVal dg As Integer) As Boolean
         If House1.Units(dg).Requires >= 0 Or House2.Units(dg).Requires >= 0 Then Return False
-        If Not Grid.Values(dg).MaskUnbound.And(Susplus1Mask).IsEmpty Then Return False
-        Return Not Grid.Values(dg).MaskUnbound.And(Susplus2Mask).IsEmpty
+        If Not Grid.Values(dg).MaskUnbound.And(Surplus1Mask).IsEmpty Then Return False
+        Return Not Grid.Values(dg).MaskUnbound.And(Surplus2Mask).IsEmpty
     End Function
 
     ''' <summary>
@@ -82,16 +82,16 @@ Public Class Segment
     ''' </summary>
     Public Function LockedInHouse2(ByVal dg As Integer) As Boolean
         If House1.Units(dg).Requires >= 0 Or House2.Units(dg).Requires >= 0 Then Return False
-        If Not Grid.Values(dg).MaskUnbound.And(Susplus2Mask).IsEmpty Then Return False
-        Return Not Grid.Values(dg).MaskUnbound.And(Susplus1Mask).IsEmpty
+        If Not Grid.Values(dg).MaskUnbound.And(Surplus2Mask).IsEmpty Then Return False
+        Return Not Grid.Values(dg).MaskUnbound.And(Surplus1Mask).IsEmpty
     End Function
 
     Public Function GetSurplus1(ByVal dg As Integer) As BitMask
-        Return Grid.Values(dg).MaskUnbound.And(Susplus1Mask)
+        Return Grid.Values(dg).MaskUnbound.And(Surplus1Mask)
     End Function
 
     Public Function GetSurplus2(ByVal dg As Integer) As BitMask
-        Return Grid.Values(dg).MaskUnbound.And(Susplus2Mask)
+        Return Grid.Values(dg).MaskUnbound.And(Surplus2Mask)
     End Function
 
 End Class

@@ -103,16 +103,16 @@ Namespace Tricks
                 If columns.Count = mayberows.Count And columns.Count = Size Then
                     'we see if we can make any eliminations
                     'no need to scan the used columns
-                    Dim eliminizations As Boolean = False
+                    Dim eliminations As Boolean = False
                     For Each ri In mayberows.Members
                         'we get the candidates, excluding the columns we already have
                         ci = Grid.Rows.Houses(ri).Units(value).SolverHash.Index And (511 - cols)
                         If ci > 0 Then
-                            If Not eliminizations Then
+                            If Not eliminations Then
                                 ' Logging and highlighting happen once, before the first
                                 ' elimination, and only when something is removed.
                                 Record(rows, cols, value, False)
-                                eliminizations = True
+                                eliminations = True
                             End If
                             'and match each of the columns that remain against our rows
                             For Each num In Hashes.Item(ci).Members
@@ -121,7 +121,7 @@ Namespace Tricks
                             Next
                         End If
                     Next
-                    If eliminizations Then Return True
+                    If eliminations Then Return True
                 Else
                     'Perhaps we can still find more contracts adding a row
                     If Hashes.Item(rows).Count <= Size AndAlso FoundColValueSet(value, bm1, cols, rows) Then Return True
@@ -148,15 +148,15 @@ Namespace Tricks
                 If rs.Count = ks.Count And rs.Count = Size Then
                     'we see if we can make any eliminations
                     'no need to scan the used rows
-                    Dim eliminizations As Boolean = False
+                    Dim eliminations As Boolean = False
                     For Each ci In Hashes.Item(cols).Members
                         'we get the candidates, excluding the rows we already have
                         ri = Grid.Columns.Houses(ci).Units(value).SolverHash.Index And (511 - rows)
                         If ri > 0 Then
-                            If Not eliminizations Then
+                            If Not eliminations Then
                                 ' True marks rows as the base lines for logging and highlighting.
                                 Record(rows, cols, value, True)
-                                eliminizations = True
+                                eliminations = True
                             End If
                             'and match each of the rows that remain against our columns
                             For Each ri2 In Hashes.Item(ri).Members
@@ -165,7 +165,7 @@ Namespace Tricks
                             Next
                         End If
                     Next
-                    If eliminizations Then Return True
+                    If eliminations Then Return True
                 Else
                     'Perhaps we can still find more contracts adding a column
                     If Hashes.Item(cols).Count <= Size AndAlso FoundRowValueSet(value, bm1, rows, cols) Then Return True

@@ -447,8 +447,8 @@ Public NotInheritable Class SueDeCoq
                 NeedDigits = Not d
 
                 ' Cells in Grid.MaskBound are dropped from both lists.
-                s1Mask = GC.Susplus1Mask.And(Grid.MaskBound.GetComplement)
-                s2Mask = GC.Susplus2Mask.And(Grid.MaskBound.GetComplement)
+                s1Mask = GC.Surplus1Mask.And(Grid.MaskBound.GetComplement)
+                s2Mask = GC.Surplus2Mask.And(Grid.MaskBound.GetComplement)
 
                 ' Only digits absent from the segment (Not d) filter the lists.
                 For Each id As Integer In NeedDigits.Members
@@ -564,7 +564,7 @@ Public NotInheritable Class SueDeCoq
 
                     found = False
                     ' eliminate candidates with the available digits found in x1
-                    For Each iq In sg.Susplus1Mask
+                    For Each iq In sg.Surplus1Mask
                         infound = False
                         For Each ik In c1.Members
                             If Cells1(ik).Index = Grid.Cells(iq).Index Then
@@ -586,7 +586,7 @@ Public NotInheritable Class SueDeCoq
                     Next iq
 
                     ' eliminate candidates with the available digits found in x2
-                    For Each iq In sg.Susplus2Mask
+                    For Each iq In sg.Surplus2Mask
                         infound = False
                         For Each ik In c2.Members
                             If Cells2(ik).Index = Grid.Cells(iq).Index Then

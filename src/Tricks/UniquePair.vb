@@ -6,7 +6,7 @@ Namespace Tricks
 Public NotInheritable Class UniquePair
     Inherits UniquenessTest
     ''' <summary>
-    ''' Runs FoundSubsetForUniqeness3, the naked-set check in a shared house. Score 280, level 3,
+    ''' Runs FoundSubsetForUniqueness3, the naked-set check in a shared house. Score 280, level 3,
     ''' type 3.
     ''' </summary>
     Public Sub New(ByVal g As Grid, ByVal n As Integer)

@@ -80,13 +80,13 @@ Public MustInherit Class UniquenessTest
             ' c and d can share a box and a line at once. Each shared house is tried and Result
             ' keeps any success, so one call may eliminate in several houses.
             If c.Box.Index = d.Box.Index Then
-                If FoundSubsetForUniqeness3(a, b, c, d, Surplus, c.Box) Then Result = True
+                If FoundSubsetForUniqueness3(a, b, c, d, Surplus, c.Box) Then Result = True
             End If
             If c.Col.Index = d.Col.Index Then
-                If FoundSubsetForUniqeness3(a, b, c, d, Surplus, c.Col) Then Result = True
+                If FoundSubsetForUniqueness3(a, b, c, d, Surplus, c.Col) Then Result = True
             End If
             If c.Row.Index = d.Row.Index Then
-                If FoundSubsetForUniqeness3(a, b, c, d, Surplus, c.Row) Then Result = True
+                If FoundSubsetForUniqueness3(a, b, c, d, Surplus, c.Row) Then Result = True
             End If
             If Result Then Return True
         End If
@@ -114,7 +114,7 @@ Public MustInherit Class UniquenessTest
     End Function
 #End Region
 
-#Region "Uniqeness Rule 1"
+#Region "Uniqueness Rule 1"
     Public NotInheritable Class LogFoundUniqueness1
         Inherits LogEntry
         Private a As Cell
@@ -197,7 +197,7 @@ Public MustInherit Class UniquenessTest
 
 #End Region
 
-#Region "Uniqeness Rule 2"
+#Region "Uniqueness Rule 2"
     ''' <summary>
     ''' Called only with a single surplus digit, so Surplus.Value is that digit. One of c or d must
     ''' take it, so it is removed from every open cell seeing both.
@@ -214,7 +214,7 @@ Public MustInherit Class UniquenessTest
 
 #End Region
 
-#Region "Uniqeness Rule 4"
+#Region "Uniqueness Rule 4"
     ''' <summary>
     ''' If V1's only places in Unit are exactly c and d, then V1 must go in one of them. Placing V2
     ''' in either would complete the deadly pattern, so V2 is removed from both. The same check is
@@ -239,8 +239,8 @@ Public MustInherit Class UniquenessTest
 
 #End Region
 
-#Region "Uniqeness Rule 3"
-    Private Function FoundSubsetForUniqeness3(ByVal a As Cell, ByVal b As Cell, ByVal c As Cell, ByVal d As Cell, ByVal Surplus As Hash, ByVal Unit As House) As Boolean
+#Region "Uniqueness Rule 3"
+    Private Function FoundSubsetForUniqueness3(ByVal a As Cell, ByVal b As Cell, ByVal c As Cell, ByVal d As Cell, ByVal Surplus As Hash, ByVal Unit As House) As Boolean
 
         Dim cx, idx2, 
             c_digit_count, 
