@@ -243,7 +243,7 @@ Partial Public Class Game
 
         ' This bitmap fixes the output size at the grid's size; every pixel is then overwritten
         ' from the window capture, shifted by xStart and yStart.
-        Dim ImageNew As New Bitmap(CType(Image, Image), Sizer.Width, Sizer.Height)
+        Dim ImageNew As New Bitmap(Image, Sizer.Width, Sizer.Height)
 
         For yScan As Integer = 0 To Sizer.Height - 1
             For xScan As Integer = 0 To Sizer.Width - 1

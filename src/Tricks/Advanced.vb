@@ -421,9 +421,9 @@ Namespace Tricks
 
         Private Sub FindCombisInUnit(ByVal un As Unit)
             For iA1 As Int32 = 0 To un.ALS.Count - 2
-                Dim a1 As ALS = DirectCast(un.ALS(iA1), ALS)
+                Dim a1 As ALS = un.ALS(iA1)
                 For iA2 As Int32 = iA1 + 1 To un.ALS.Count - 1
-                    Dim a2 As ALS = DirectCast(un.ALS(iA2), ALS)
+                    Dim a2 As ALS = un.ALS(iA2)
                     ' Sets that share a cell cannot form a pair.
                     If Not a1.Mask.Overlaps(a2.Mask) Then
                         For Each v1 As ALSValue In a1.Values
