@@ -297,7 +297,7 @@ Public Class Cell
             pc.Suppress(False, um)
         Next
         'adjust strategy for unconditional placements
-        If NewStatus <> CellStatus.Given Then Me.Grid.UseSolvingTechniques(4)
+        If NewStatus <> CellStatus.Given Then Me.Grid.UseSolvingTechniques(Options.MaximumLevel)
         Me.Grid.IncrementFillCount(NewStatus)
         If Me.Grid.Tools.Current = ToolType.Hatch AndAlso Me.Grid.Tools.Value Is Me.Contains Then Me.HatchSourceOn()
     End Sub

@@ -74,7 +74,7 @@ Public Class GUIBrushes
         Colors(12) = New SolidBrush(gc.E1)
         Colors(13) = New SolidBrush(gc.F1)
         Colors(14) = New SolidBrush(gc.G1)
-        Colors(15) = New SolidBrush(gc.Exclude)
+        Colors(Options.ExcludeColorIndex) = New SolidBrush(gc.Exclude)
         Colors(16) = New SolidBrush(gc.Conflict)
         Colors(17) = New SolidBrush(gc.Confirm)
     End Sub

@@ -68,7 +68,7 @@ Public Class Generator
 
         MinScore = 0
         MaxScore = Integer.MaxValue
-        Level = 4
+        Level = Options.MaximumLevel
 
         ' Validators keep the range 0 to Integer.MaxValue, so both kinds are allowed.
         If Not IsValidator Then
@@ -77,7 +77,7 @@ Public Class Generator
             If Level > 0 Then
                 MinScore = Me.Grid.Options.GenerateLimit(Level - 1)
             End If
-            If Level < 4 Then
+            If Level < Options.MaximumLevel Then
                 MaxScore = Me.Grid.Options.GenerateLimit(Level)
             End If
             ' Floors keep a usable score window: MaxScore is at least 350 and MinScore at least

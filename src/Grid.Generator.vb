@@ -22,7 +22,7 @@ Partial Public Class Grid
             gen.CreateNext()
             Dim score As Integer = Rate(gen.LastGivens)
             RaiseEvent SetupAttempt(count, score, level)
-            If score >= 0 AndAlso (level = 0 OrElse score > Options.GenerateLimit(level - 1)) AndAlso (level = 4 OrElse score <= Options.GenerateLimit(level)) Then
+            If score >= 0 AndAlso (level = Difficulty.Easy OrElse score > Options.GenerateLimit(level - 1)) AndAlso (level = Difficulty.Unfair OrElse score <= Options.GenerateLimit(level)) Then
                 CopyToSetup(Setups.Replace(), False)
                 PlayCurrentSetup()
                 Return True

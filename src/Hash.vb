@@ -84,7 +84,7 @@ Public Class Hash
     End Operator
     <System.Diagnostics.DebuggerStepThrough()> _
     Public Shared Operator Not(ByVal hsh As Hash) As Hash
-        Return Hashes.Item(hsh.Index Xor 511)
+        Return Hashes.Item(hsh.Index Xor Hashes.Maximum)
     End Operator
     <System.Diagnostics.DebuggerStepThrough()> _
     Public Shared Operator +(ByVal hsh As Hash, ByVal val As Integer) As Hash

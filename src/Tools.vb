@@ -171,7 +171,7 @@ Public Class Tools
             ' Peers always starts with an empty set, even when a number is passed.
             Me.Values = 0
         ElseIf nbr.IsAll Then
-            Me.Values = 511
+            Me.Values = Hashes.Maximum
         Else
             Me.Values = nbr.Hash.Index
         End If
@@ -212,7 +212,7 @@ Public Class Tools
 
         ' NO UP NO DOWN for ZERO, FILL or ALL
 
-        If Me.Values = 0 Or Me.Values = 511 Then Exit Sub
+        If Me.Values = 0 Or Me.Values = Hashes.Maximum Then Exit Sub
 
         ' Move down while keeping the SIZE constant; skipping ALL (511)
 
@@ -222,7 +222,7 @@ Public Class Tools
         ' always ends, at worst back at the start value.
         Do
             Values -= 1 ' Down
-            If Me.Values = 0 Then Me.Values = 511 ' At bottom of list, ALL is above ZERO
+            If Me.Values = 0 Then Me.Values = Hashes.Maximum ' At bottom of list, ALL is above ZERO
         Loop Until Hashes.Item(Me.Values).Count = count
         ' Hatches are rebuilt for the new value. Other tools only need the redraw.
         If Me.Current = ToolType.Hatch Then
@@ -237,14 +237,14 @@ Public Class Tools
 
         ' NO UP NO DOWN for ZERO, FILL or ALL
 
-        If Me.Values = 0 Or Me.Values = 511 Then Exit Sub
+        If Me.Values = 0 Or Me.Values = Hashes.Maximum Then Exit Sub
 
         ' Move up while keeping the SIZE constant
         Dim count As Integer = Hashes.Item(Me.Values).Count
         Do
             Values += 1 ' Up
             ' 511 wraps to 1, so browsing upward never lands on ALL.
-            If Me.Values = 511 Then Me.Values = 1 ' At top of list, FILL is below ALL
+            If Me.Values = Hashes.Maximum Then Me.Values = 1 ' At top of list, FILL is below ALL
         Loop Until Hashes.Item(Me.Values).Count = count
         If Me.Current = ToolType.Hatch Then
             ClearCurrentHatches()

@@ -23,7 +23,7 @@ Public Class UltraColor
         ReDim UnitCandidateCount(cd.Grid.ActiveHouses.Count - 1, 8)
         ReDim UnitSolved(cd.Grid.ActiveHouses.Count - 1, 8)
         TrueColor = sc
-        FalseColor = 15
+        FalseColor = Options.ExcludeColorIndex
         ' Entries leave in first-in, first-out order, so every consequence at one depth is handled
         ' before deeper ones.
         Stack = New Queue(200)
