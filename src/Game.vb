@@ -213,10 +213,11 @@ Partial Public Class Game
 
     Private StatusMessage As String
 
-    ' Displays the tooltip of the sizegrip; so far only plasma balls do this.
+    ' Shows the tip text of the status-bar panel under the mouse pointer (set in Game_MouseMove).
     Private SbTooltip As ToolTip
 
-    ' What kind of print are we doing? 0 = puzzle + solution, 1 puzzle, 2 solution
+    ' What kind of print are we doing? 1 = original puzzle, 2 = current state without pencil marks,
+    ' 3 = current state with pencil marks
     Private PrintMethod As Integer
 
     ' Actual popup coordinates
