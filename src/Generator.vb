@@ -68,7 +68,7 @@ Public Class Generator
 
         MinScore = 0
         MaxScore = Integer.MaxValue
-        Level = 4
+        Level = Options.MaximumLevel
 
         ' Validators keep the range 0 to Integer.MaxValue, so both kinds are allowed.
         If Not IsValidator Then
@@ -77,7 +77,7 @@ Public Class Generator
             If Level > 0 Then
                 MinScore = Me.Grid.Options.GenerateLimit(Level - 1)
             End If
-            If Level < 4 Then
+            If Level < Options.MaximumLevel Then
                 MaxScore = Me.Grid.Options.GenerateLimit(Level)
             End If
             ' Floors keep a usable score window: MaxScore is at least 350 and MinScore at least
@@ -778,16 +778,16 @@ Public Class Generator
             NextConstraint.PrevConstraint = PrevConstraint
 
             ' For each row with a 1 in this column
-            ' (each constaint points to first member, which points to subsequent rows)
+            ' (each constraint points to first member, which points to subsequent rows)
             Dim requiringChoice As Dancer = NextMember
             Do While Not requiringChoice.IsConstraint
 
                 ' Find all other entries in that row
-                Dim otherConstain As Dancer = requiringChoice.NextPeer
-                Do While otherConstain IsNot requiringChoice
+                Dim otherConstraint As Dancer = requiringChoice.NextPeer
+                Do While otherConstraint IsNot requiringChoice
                     ' Delete row entries from other columns
-                    otherConstain.Unlink()
-                    otherConstain = otherConstain.NextPeer
+                    otherConstraint.Unlink()
+                    otherConstraint = otherConstraint.NextPeer
                 Loop
                 requiringChoice = requiringChoice.NextMember
             Loop

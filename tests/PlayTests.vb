@@ -169,6 +169,21 @@ Public Class PlayTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ShiftClickKeepsTheFocusInTheSelection()
+        Using frm As Game = PlayGame(Easy)
+            Dim gd As Grid = Field(Of Grid)(frm, "Grid")
+            Dim sel As CellSelection = gd.Selection
+            ' Shift+Right, then a shift-click two rows down that leaves R6C4 out of the rectangle.
+            sel.Append(gd.Locations(48), True)
+            sel.Append(gd.Locations(56), False)
+            Assert.True(sel.Locations.Contains(sel.Current))
+            Invoke(frm, "NumberKeyPressed", Numbers.Item(4))
+            Assert.Equal("5", gd.Cells(47).Contains.Symbol)
+            Assert.True(gd.Cells(48).Contains.IsNone)
+        End Using
+    End Sub
+
 #End Region
 
 #Region "Tools and Views"
@@ -204,7 +219,7 @@ Public Class PlayTests
         Using frm As Game = PlayGame(Easy)
             Dim gd As Grid = Field(Of Grid)(frm, "Grid")
             Dim rb As Rectangle = gd.Cells(0).Painter.RectBack
-            Invoke(frm, "Form1_MouseDown", frm, New MouseEventArgs(MouseButtons.None, 1, rb.X + 2, rb.Y + 2, 0))
+            Invoke(frm, "Game_MouseDown", frm, New MouseEventArgs(MouseButtons.None, 1, rb.X + 2, rb.Y + 2, 0))
             Invoke(frm, "MouseRightControlClick")
             Assert.Equal(ToolType.Hatch, gd.Tools.Current)
             ' The grid is painted at once, not left for a later repaint.

@@ -166,6 +166,19 @@ Public Class SolverTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ThumbDragsThroughALongLog()
+        ' 200 rounds on an 81-pixel track leave less than one pixel a position.
+        Dim box As New ItemBox With {.Left = 0, .Top = 0, .Width = 100, .Height = 112, .Rows = 8}
+        box.SetScrollMeasurements()
+        box.SetCount(200)
+        box.StartScroll()
+        Assert.True(box.MovedScroll(500))
+        Assert.Equal(box.MaxPos, box.Pos)
+        Assert.True(box.MovedScroll(0))
+        Assert.Equal(0, box.Pos)
+    End Sub
+
 #End Region
 
 #Region "Techniques"
@@ -193,6 +206,7 @@ Public Class SolverTests
         Assert.Equal("R2C5-6 R4C4-6", FirstStep(PlayGrid("024070003750000000106200000001095000500407009000130400000006704000000068900040530", True), "SK"))
         Assert.Equal("R9C5-1", FirstStep(PlayGrid("600000000072009400014650030007080010008403600090070300040025190009300240000000003", True), "2S"))
         Assert.Equal("R2C4-8", FirstStep(PlayGrid("072000000400006190006403020000030740005908000260040900000080609000300001800100070", True), "YC"))
+        Assert.Equal("R2C4-9", FirstStep(PlayGrid("024070003750000000106200000001095000500407009000130400000006704000000068900040530", True), "YC"))
     End Sub
 
     <Fact>
@@ -204,6 +218,17 @@ Public Class SolverTests
     Public Sub ColoringAndMedusaEliminate()
         Assert.Equal("R4C8-6", FirstStep(PlayGrid("380009200700080059000604300008400000090050000502000007807000003040000000010002705", True), "CT"))
         Assert.Equal("R8C3-6", FirstStep(PlayGrid("054006000360100000100050000010020007008307900700040080000090006000008094000400310", True), "MT"))
+    End Sub
+
+    <Fact>
+    Public Sub ColorWingKeepsEveryExclusion()
+        Dim gd As Grid = SetupGrid("500608902602095348008002067000760003420053090703924806960537084287409035300286070")
+        For Each t As Tricks.Trick In gd.Tricks.Items
+            t.Enabled = TypeOf t Is Tricks.ColorWing
+        Next
+        gd.Tricks.Initialized()
+        Assert.True(gd.StartPlayMode(LoadType.PlaySetup))
+        Assert.Equal("R4C8-1", FirstStep(gd, "MC"))
     End Sub
 
     <Fact>

@@ -196,16 +196,16 @@ Partial Public Class Game
   Private Sub MenuSCDN_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McNightmareC.Click, McNightmareA.Click
     OpenNightmare()
   End Sub
-  Private Sub MenuItem18_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteMildC.Click, McLiteMildA.Click
+  Private Sub MenuLiteMild_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteMildC.Click, McLiteMildA.Click
     OpenLite(0)
   End Sub
-  Private Sub MenuItem19_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteModestC.Click, McLiteModestA.Click
+  Private Sub MenuLiteModest_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteModestC.Click, McLiteModestA.Click
     OpenLite(1)
   End Sub
-  Private Sub MenuItem20_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteMeanC.Click, McLiteMeanA.Click
+  Private Sub MenuLiteMean_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteMeanC.Click, McLiteMeanA.Click
     OpenLite(2)
   End Sub
-  Private Sub MenuItem21_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteManiacC.Click, McLiteManiacA.Click
+  Private Sub MenuLiteManiac_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McLiteManiacC.Click, McLiteManiacA.Click
     OpenLite(3)
   End Sub
   Private Sub MenuGaby1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles McGabyEasyC.Click, McGabyEasyA.Click
@@ -531,7 +531,15 @@ Public Class ItemBox
   Public Function MovedScroll(ByVal yd As Integer) As Boolean
     ' yd is the pixel offset since StartScroll. The \ operator truncates toward zero, so with 2
     ' pixels per position, yd 7 moves 3 and yd -7 moves -3.
-    Dim PsNew As Integer = ScrollStartPos + yd \ VerticalUnitsPerPos
+    Dim PsNew As Integer
+    If VerticalUnitsPerPos > 0 Then
+      PsNew = ScrollStartPos + yd \ VerticalUnitsPerPos
+    Else
+      ' Less than one pixel per position: map the offset across the whole track instead.
+      Dim Track As Integer = ScrollBackRect.Height - ScrollButtonRect.Height
+      If Track <= 0 Then Return False
+      PsNew = ScrollStartPos + CInt(CLng(yd) * MaxPos \ Track)
+    End If
     If PsNew <> Pos Then
       Dim PsOld As Integer = Pos
       SetPos(PsNew)
