@@ -536,9 +536,7 @@ Public Class ItemBox
       PsNew = ScrollStartPos + yd \ VerticalUnitsPerPos
     Else
       ' Less than one pixel per position: map the offset across the whole track instead.
-      Dim Track As Integer = ScrollBackRect.Height - ScrollButtonRect.Height
-      If Track <= 0 Then Return False
-      PsNew = ScrollStartPos + CInt(CLng(yd) * MaxPos \ Track)
+      PsNew = ScrollStartPos + CInt(CLng(yd) * MaxPos \ (ScrollBackRect.Height - ScrollButtonRect.Height))
     End If
     If PsNew <> Pos Then
       Dim PsOld As Integer = Pos
