@@ -77,7 +77,7 @@ Namespace Tricks
                 ReDim Units(Max)
                 ' 511 sets all nine digit bits, so after the loop OtherDigitMask keeps only digits
                 ' outside the set.
-                DigitMask = 0 : OtherDigitMask = 511
+                DigitMask = 0 : OtherDigitMask = Hashes.Maximum
                 For i = 0 To Max
                     Units(i) = un(i)
                     DigitInSet(un(i).Index) = True

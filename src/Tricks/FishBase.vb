@@ -106,7 +106,7 @@ Namespace Tricks
                     Dim eliminations As Boolean = False
                     For Each ri In mayberows.Members
                         'we get the candidates, excluding the columns we already have
-                        ci = Grid.Rows.Houses(ri).Units(value).SolverHash.Index And (511 - cols)
+                        ci = Grid.Rows.Houses(ri).Units(value).SolverHash.Index And (Hashes.Maximum - cols)
                         If ci > 0 Then
                             If Not eliminations Then
                                 ' Logging and highlighting happen once, before the first
@@ -151,7 +151,7 @@ Namespace Tricks
                     Dim eliminations As Boolean = False
                     For Each ci In Hashes.Item(cols).Members
                         'we get the candidates, excluding the rows we already have
-                        ri = Grid.Columns.Houses(ci).Units(value).SolverHash.Index And (511 - rows)
+                        ri = Grid.Columns.Houses(ci).Units(value).SolverHash.Index And (Hashes.Maximum - rows)
                         If ri > 0 Then
                             If Not eliminations Then
                                 ' True marks rows as the base lines for logging and highlighting.

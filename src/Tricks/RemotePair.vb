@@ -24,7 +24,7 @@ Namespace Tricks
             ' no group yet. Nine digits give at most 36 pairs, so 64 slots are more than enough.
             Dim groups(64) As Group
             ' Sized for DigitHash.Index values 0 to 511.
-            Dim groupindex(511) As Integer
+            Dim groupindex(Hashes.Maximum) As Integer
             Dim lastgroup As Integer = 0
             For Each m In Grid.Cells
                 'there are 2 choices

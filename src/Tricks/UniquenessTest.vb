@@ -252,8 +252,8 @@ Public MustInherit Class UniquenessTest
 
         ' Look for other unsolved cells in the unit, if there are 2 or 3 remaining
         ' will their combined digits form a naked set?
-        mask1 = 511
-        mask2 = 511
+        mask1 = Hashes.Maximum
+        mask2 = Hashes.Maximum
         c_unit_count = 1 ' So we don't find cells a and b again
         c_digit_count = 3
         events = c.DigitHash Or d.DigitHash
@@ -298,7 +298,7 @@ Public MustInherit Class UniquenessTest
         ElseIf c_digit_count = (Surplus.Count + 2) And (mask1 > 0) Then
             Grid.Rounds.Current.SetTrick(Me, New LogFoundUniqueness3(a, b, c, d, Surplus, Unit), True)
             For Each cx In Hashes.Item(mask1).Members
-                For Each candx In (Unit.Cells(cx).DigitHash And (511 - Surplus.Index)).Members
+                For Each candx In (Unit.Cells(cx).DigitHash And (Hashes.Maximum - Surplus.Index)).Members
                     Unit.Cells(cx).Candidates(candx).Eliminate(True)
                 Next ''candx
             Next ''cx
