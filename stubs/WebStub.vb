@@ -1,7 +1,8 @@
 ' Stand-in for the puzzle web sites (the daily grid, the UK, brainbashers-style, playr and
 ' Australian sites) and the support site's version check, none of which this machine can reach.
 ' It listens on 127.0.0.1 and answers the program's requests, sent to it as to an HTTP proxy, with
-' pages in the shape each loader of Game.DownloadsAndMenus.vb reads. The puzzles come from the file it is given.
+' pages in the shape each loader of Game.DownloadsAndMenus.vb reads. The puzzles come from the
+' file it is given.
 
 Imports System.Net.Sockets
 Imports System.Text
