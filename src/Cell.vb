@@ -250,7 +250,7 @@ Public Class Cell
         If Me.Contains.IsNone Then
             Me.Status = CellStatus.Pen1
         Else
-            Me.Grid.DecrementFillCount(Me.Status)
+            Me.ClearValue(Nothing)
             Me.Status = CellStatus.Correction
         End If
         Me.Contains = Numbers.Item(CInt(Me.SolverValue))

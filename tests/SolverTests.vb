@@ -95,11 +95,15 @@ Public Class SolverTests
         Dim gd As Grid = PlayGrid(Easy)
         Dim filled As Boolean = False
         AddHandler gd.AllCellsFilled, Sub() filled = True
+        Dim ones As Integer = gd.Values(0).FillCount
         gd.DoMove(gd.Cells(2), Numbers.Item(0))
         gd.ReSolve()
         gd.SolveAll()
         Assert.Equal("4", gd.Cells(2).Contains.Symbol)
         Assert.Equal(81, gd.FillCount)
+        ' The wrong 1 is cleared from its digit's count and from the candidates of its peers.
+        Assert.Equal(ones, gd.Values(0).FillCount)
+        Assert.Equal(0, gd.Cells(29).Candidates(0).PlacedPeers)
         Assert.True(filled)
     End Sub
 
