@@ -162,33 +162,33 @@ Partial Public Class EditOptions
 
         Dim iTest As Integer
         If IsNumeric(GenerateLimit1.Text) Then
-            iTest = Integer.Parse(GenerateLimit1.Text)
+            iTest = CInt(GenerateLimit1.Text)
             ' Values of 300 or less are dropped without a message and the stored limit stays as it
             ' was.
             If iTest > 300 Then Grid.Options.GenerateLimit(0) = iTest
         End If
         If IsNumeric(GenerateLimit2.Text) Then
-            iTest = Integer.Parse(GenerateLimit2.Text)
+            iTest = CInt(GenerateLimit2.Text)
             ' Each limit must be higher than the one before it, compared with the value already
             ' stored above. Entering 400 then 350 stores 400 in slot 0 and keeps the old slot 1,
             ' because 350 is not above 400. Keep these four checks in this order.
             If iTest > Grid.Options.GenerateLimit(0) Then Grid.Options.GenerateLimit(1) = iTest
         End If
         If IsNumeric(GenerateLimit3.Text) Then
-            iTest = Integer.Parse(GenerateLimit3.Text)
+            iTest = CInt(GenerateLimit3.Text)
             If iTest > Grid.Options.GenerateLimit(1) Then Grid.Options.GenerateLimit(2) = iTest
         End If
         If IsNumeric(GenerateLimit4.Text) Then
-            iTest = Integer.Parse(GenerateLimit4.Text)
+            iTest = CInt(GenerateLimit4.Text)
             If iTest > Grid.Options.GenerateLimit(2) Then Grid.Options.GenerateLimit(3) = iTest
         End If
         If IsNumeric(GenerateAttempts.Text) Then
-            iTest = Integer.Parse(GenerateAttempts.Text)
+            iTest = CInt(GenerateAttempts.Text)
             ' Only a positive count is stored; anything else keeps the previous value.
             If iTest > 0 Then Grid.Options.GenerateAttempts = iTest
         End If
         If IsNumeric(SPW.Text) Then
-            iTest = Integer.Parse(SPW.Text)
+            iTest = CInt(SPW.Text)
             ' This matches the minimum of 82 enforced in SPW_Validating.
             If iTest > 81 Then Grid.Options.SPW = iTest
         End If
@@ -435,7 +435,7 @@ Partial Public Class EditOptions
             Return
         Else
             t = DirectCast(Tricks.Items(Tricks.SelectedIndex), Tricks.Trick)
-            t.BaseScoreEdit = Integer.Parse(TrickScore.Text)
+            t.BaseScoreEdit = CInt(TrickScore.Text)
         End If
     End Sub
 
@@ -447,7 +447,7 @@ Partial Public Class EditOptions
             Return
         Else
             t = DirectCast(Tricks.Items(Tricks.SelectedIndex), Tricks.Trick)
-            t.AdminScoreEdit = Integer.Parse(TrickAdmin.Text)
+            t.AdminScoreEdit = CInt(TrickAdmin.Text)
         End If
     End Sub
 

@@ -26,11 +26,17 @@ Public Class OptionsTests
                         gd.Tricks.SetEnabled(GetType(Tricks.XWing), False)
                         Using dlg As New EditOptions(gd)
                             Field(Of CheckBox)(dlg, "CopyGridLines").Checked = False
+                            ' Whole numbers are stored from decimal input, which the number checks accept.
+                            Field(Of TextBox)(dlg, "TrickScore").Text = "12.4"
+                            Invoke(dlg, "TrickScore_Validating", dlg, New System.ComponentModel.CancelEventArgs())
+                            Field(Of TextBox)(dlg, "SPW").Text = "1000.4"
                             Invoke(dlg, "ButtonAccept_Click", dlg, EventArgs.Empty)
                         End Using
                         Assert.Single(Directory.GetFiles(folder, "Settings.ini", SearchOption.AllDirectories))
                         Dim other As Grid = NewGrid()
                         Assert.False(other.Options.CopyGridLines)
+                        Assert.Equal(1000, other.Options.SPW)
+                        Assert.Equal(12, CType(other.Tricks.Items(0), Tricks.Trick).BaseScore)
                         Assert.DoesNotContain(other.Tricks.EnabledItems.Cast(Of Tricks.Trick), Function(t) TypeOf t Is Tricks.XWing)
                     End Sub)
     End Sub
